@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents IC_Gleise As ToolStripButton
+    Friend WithEvents ctx_Menue_1 As ContextMenuStrip
+    Friend WithEvents ctx_SpalteHinzu As ToolStripMenuItem
+    Friend WithEvents ctx_ZeileHinzu As ToolStripMenuItem
+    Friend WithEvents IC_Vergroessern As ToolStripButton
+    Friend WithEvents IC_Verkleinern As ToolStripButton
+    Friend WithEvents mnu_Datei As ToolStripMenuItem
+    Friend WithEvents mnu_Beenden As ToolStripMenuItem
+    Friend WithEvents IC_Oeffnen As ToolStripButton
+    Friend WithEvents IC_Speichern As ToolStripButton
+    Friend WithEvents IC_SpeichernUnter As ToolStripButton
+    Friend WithEvents bt_Farbspender As ToolStripButton
+    Friend WithEvents mnu_Bearbeiten As ToolStripMenuItem
+    Friend WithEvents mnu_Kopieren As ToolStripMenuItem
+    Friend WithEvents mnu_Einfügen As ToolStripMenuItem
+    Friend WithEvents mnu_Ausschneiden As ToolStripMenuItem
+    Friend WithEvents OpenFileDialog1 As OpenFileDialog
+    Friend WithEvents SaveFileDialog1 As SaveFileDialog
+    Friend WithEvents IC_Vorschau As ToolStripButton
+    Friend WithEvents IC_Neu As ToolStripButton
+    Friend WithEvents mnu_Neu As ToolStripMenuItem
+    Friend WithEvents mnu_Oeffnen As ToolStripMenuItem
+    Friend WithEvents mnu_Speichern As ToolStripMenuItem
+    Friend WithEvents mnu_SpeichernUnter As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents mnu_Spalte As ToolStripMenuItem
+    Friend WithEvents mnu_Reihe As ToolStripMenuItem
+    Friend WithEvents mnu_Ansicht As ToolStripMenuItem
+    Friend WithEvents mnu_Vergroessern As ToolStripMenuItem
+    Friend WithEvents mnu_Verkleinern As ToolStripMenuItem
+    Friend WithEvents mnu_Hilfe_Oben As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents ctx_Ausschneiden As ToolStripMenuItem
+    Friend WithEvents ctx_Kopieren As ToolStripMenuItem
+    Friend WithEvents ctx_Einfuegen As ToolStripMenuItem
+    Friend WithEvents mnu_Loeschen As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents ctx_Loeschen As ToolStripMenuItem
+    Friend WithEvents mnu_mS_Loeschen As ToolStripMenuItem
+    Friend WithEvents mnu_mR_loeschen As ToolStripMenuItem
+    Friend WithEvents ctx_mS_Loeschen As ToolStripMenuItem
+    Friend WithEvents ctx_mR_Loeschen As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents IC_mS_hinzu As ToolStripButton
+End Class
