@@ -14,12 +14,12 @@ Public Class Funktionen
     ''' </summary>
     Public Declare Ansi Function GetPrivateProfileString Lib "kernel32" _
 Alias "GetPrivateProfileStringA" _
-(ByVal lpApplicationName As String, _
-ByVal lpSchlüsselName As String, _
-ByVal lpDefault As String, _
+(<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+<MarshalAs(UnmanagedType.LPStr)> ByVal lpSchlüsselName As String, _
+<MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
 ByVal lpReturnedString As String, _
 ByVal nSize As Integer, _
-ByVal lpFileName As String) _
+<MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) _
 As Integer
 
     ''' <summary>
@@ -109,6 +109,8 @@ As Integer
                     sStr = Left(sI2, iStr2)
 
                     If sStr = "" Then Exit For
+                    Tr = New Daten_Tree With {.Datei = AppName, .Abschnitt = sStr2, .Name = sStr}
+                    Trees.Add(Tr)
 
                 Next i
             End If
@@ -342,7 +344,7 @@ As Integer
     ''' LTexte. An unknown prefix gives only three "0" entries and no label, so callers must check
     ''' Count before reading index 3 or beyond. The numbers are stored as strings.
     ''' </summary>
-    Public Function IconIDfestlegen(_Name As String, LTexte) As List(Of String)
+    Public Function IconIDfestlegen(_Name As String, LTexte As List(Of String)) As List(Of String)
         Dim _erg As New List(Of String)
 
         ' The underscore after the number keeps "_1_0" from matching "_10_0" or "_1000_0", so the

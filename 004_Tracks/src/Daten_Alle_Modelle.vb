@@ -20,6 +20,10 @@ Public Class Daten_Alle_Modelle
     Public ModellTyp As String
     Public Shopset As String
     Public ShopWert As String
+    Public Dateiname As String
+    Public Bildname As String
+    Public breite As Integer
+    Public hoehe As Integer
 End Class
 
 ''' <summary>

@@ -4,6 +4,7 @@
 ''' </summary>
 Public Class Daten_GO_Immobilie
     Public IM_Index As Integer
+    Public Typ As ImmoTyp
     Public AnzeigeFilter As Boolean
 
     Public GebaudesammlungID As Integer
@@ -80,6 +81,14 @@ Public Class Daten_GO_Immobilie
     Public TipBGCB As Single
 
 End Class
+
+''' <summary>
+''' Moko: a building that carries a collector of track pieces.
+''' </summary>
+Public Enum ImmoTyp
+    Immobilie
+    Moko
+End Enum
 
 ''' <summary>
 ''' Both fields are String here, while Daten_Achse keeps fields with the same names as Single.

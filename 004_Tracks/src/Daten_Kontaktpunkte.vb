@@ -52,6 +52,7 @@ Public Class Daten_KP
     Public Group As String
     Public SignalData As String
     Public KontaktZiel As String
+    Public Sound As String
 
 
     Public Wechseln As String

@@ -6,6 +6,11 @@ Public Class Daten_Verbindung
     Public Anschluss1 As String
     Public GleisID2 As Integer
     Public Anschluss2 As String
+    ''' <summary>
+    ''' Anschluss1/2 as connector numbers: 0 Anfang, 1 Ende, 2 EndeAbzweig, 3 EndeKoAbzweig.
+    ''' </summary>
+    Public GleisAnschluss1 As Integer
+    Public GleisAnschluss2 As Integer
     Public SystemID As Integer
 
     Public GLVIndex As Integer

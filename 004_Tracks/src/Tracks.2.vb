@@ -112,8 +112,8 @@ Partial Public Class Tracks
 #Region "Sichtposten"
 
     ''' <summary>
-    ''' Places each signal whose markiert equals _Markiert on its track, found by V_KeyID_A within
-    ''' V_SystemID_A. With no matching track SX and SY stay unchanged, and with several the last one
+    ''' Places each signal whose markiert equals _Markiert on its track, found by GleisID within
+    ''' GleisSystem. With no matching track SX and SY stay unchanged, and with several the last one
     ''' wins. A ParaOderAnti other than 0 or 1 sets nothing.
     ''' </summary>
     Public Sub Signal_Berechnen_V_Signal(ByVal _Liste_Signale As List(Of Daten_Signal),
@@ -125,7 +125,7 @@ Partial Public Class Tracks
                                          Select lsign
 
             For Each _Gleis In From gleis In _Liste_Splines _
-                                  Where gleis.GleisID = l_signal.V_KeyID_A And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                                  Where gleis.GleisID = l_signal.GleisID And gleis.GleisSystemID = l_signal.GleisSystem _
                                   Select gleis
 
                 Dim pos_y As Single
@@ -226,11 +226,11 @@ Partial Public Class Tracks
                                         Select lsign
 
             For Each _Gleis In From gleis In _Liste_Splines _
-                                    Where gleis.GleisID = l_signal.V_KeyID_A And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                                    Where gleis.GleisID = l_signal.GleisID And gleis.GleisSystemID = l_signal.GleisSystem _
                                     Select gleis
 
 
-                If l_signal.V_SystemID_A = _Gleis.GleisSystemID Then
+                If l_signal.GleisSystem = _Gleis.GleisSystemID Then
 
 
                     ' For ParaOderAnti 1 the signal looks toward the track end, so the distance
@@ -280,7 +280,7 @@ Partial Public Class Tracks
 
                 'die künftige Haltetafel steht am Anfang des Gleises 
                 For Each g In From gleis In _Liste_Splines _
-         Where gleis.GleisID = l_signal.V_KeyID_A And gleis.GleisSystemID = l_signal.V_SystemID_A _
+         Where gleis.GleisID = l_signal.GleisID And gleis.GleisSystemID = l_signal.GleisSystem _
          Select gleis
 
                     If l_signal.ParaOderAnti = 0 Then
@@ -385,11 +385,11 @@ Partial Public Class Tracks
                 ' measured from the end where that track was entered.
                 Do
                     For Each g In From gleis In _Liste_Splines _
-                          Where gleis.GleisID = last_distanz And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                          Where gleis.GleisID = last_distanz And gleis.GleisSystemID = l_signal.GleisSystem _
                           Select gleis
 
                         For Each gg In From gleis In _Liste_Splines _
-                        Where gleis.GleisID = last_distanz And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                        Where gleis.GleisID = last_distanz And gleis.GleisSystemID = l_signal.GleisSystem _
                         Select gleis
 
                             ' A track whose Anfang is the track just left was entered at its
@@ -448,7 +448,7 @@ Partial Public Class Tracks
                     ' When letzter is empty, neither this branch nor the "Gegenfahrt" one runs,
                     ' and SX1 to SY2 keep their values.
                     For Each g In From gleis In _Liste_Splines _
-                  Where gleis.GleisID = n_gleis_id And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                  Where gleis.GleisID = n_gleis_id And gleis.GleisSystemID = l_signal.GleisSystem _
                   Select gleis
 
                         If l_signal.ParaOderAnti = 0 Then
@@ -565,7 +565,7 @@ Partial Public Class Tracks
                 If letzter = "Gegenfahrt" Then
 
                     For Each g In From gleis In _Liste_Splines _
-                    Where gleis.GleisID = n_gleis_id And gleis.GleisSystemID = l_signal.V_SystemID_A _
+                    Where gleis.GleisID = n_gleis_id And gleis.GleisSystemID = l_signal.GleisSystem _
                     Select gleis
 
                         If l_signal.ParaOderAnti = 0 Then

@@ -94,7 +94,7 @@ Partial Public Class Tracks
         AR.ausrichtung = _XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@ausrichtung
 
         Dim Spline_Gefunden = From _G In _Splines
-                              Where _G.Gleissystemindex = AR.gleissystemID And _G.Gleisindex = AR.gleisID
+                              Where _G.GleisSystemID = AR.gleissystemID And _G.GleisID = AR.gleisID
                               Select _G
         ' If several tracks match, the last one wins. If none match, position, direction and
         ' curvature stay 0.

@@ -41,10 +41,10 @@ Partial Public Class Tracks
 
         ' Alle Signale durchsuchen
 
-        For Each _Signale In (From alleSignale As Daten_Signal In _Liste_Signale Where alleSignale.TRA.IstMarkiert = _Markiert Select alleSignale)
+        For Each _Signale In (From alleSignale As Daten_Signal In _Liste_Signale Where alleSignale.Markiert = _Markiert Select alleSignale)
 
             ' Gleis finden
-            For Each _Gleise In (From gl In _Liste_Splines Where gl.TRA.IstMarkiert = _Markiert Select gl)
+            For Each _Gleise In (From gl In _Liste_Splines Where gl.Markiert = _Markiert Select gl)
                 ' Nachsehen, ob das Gleis, des Signals in der Liste der Gleise ist.
                 If _Signale.GleisID = _Gleise.GleisID And _Gleise.GleisSystemID = _Signale.GleisSystem Then
                     If _Signale.ParaOderAnti = 1 Then
@@ -485,12 +485,12 @@ Partial Public Class Tracks
         'Für alle Signale, die sich im FS befinden
         ' Alle FS - Signale finden
         For Each _Signale In (From alleSignale As Daten_Signal In _Liste_Signale _
-                              Where alleSignale.TRA.IstMarkiert = _Markiert Select alleSignale)
+                              Where alleSignale.Markiert = _Markiert Select alleSignale)
 
             ' There is no GleisID test here. Each marked track in turn overwrites SX1 to SY2, and
             ' the last one in list order remains.
             For Each _Gleise In (From _GleisSplines In _Liste_Splines _
-                                 Where _GleisSplines.TRA.IstMarkiert = _Markiert _
+                                 Where _GleisSplines.Markiert = _Markiert _
                                  Select _GleisSplines)
 
                 ' Signals of type "SG" get no pole points.

@@ -260,48 +260,47 @@ Partial Public Class Tracks
                 _Gleis.ZY = (_Gleis.Laenge / 100 * _Gleis.DirY + _Gleis.PosY / 100) * -1
             End If
 
-            ' Neighbour lookup, where the last match always wins. This query ignores the connector
-            ' number, so Anfang takes the last connection in _GLV whose GleisID1 is this piece.
-            ' vGL5 runs later and overwrites Anfang whenever this piece is GleisID2 at connector
-            ' 0, so the order of these blocks decides the result.
-            Dim vGL1 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            ' Neighbour lookup, where the last match always wins. Connector 0 of this piece fills
+            ' Anfang. vGL5 runs later and overwrites Anfang whenever this piece is GleisID2 at
+            ' connector 0, so the order of these blocks decides the result.
+            Dim vGL1 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 0).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL1
                 _Gleis.Anfang = GL_Eintrag.GleisID2
             Next
 
             ' Connector 1 fills Fahrt, 2 fills Abzweig and 3 fills KoAbzweig. With duplicates, the
             ' last connection listed wins.
-            Dim vGL2 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 1).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            Dim vGL2 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 1).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL2
                 _Gleis.Fahrt = GL_Eintrag.GleisID2
             Next
 
-            Dim vGL3 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 2).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            Dim vGL3 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 2).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL3
                 _Gleis.Abzweig = GL_Eintrag.GleisID2
             Next
 
-            Dim vGL4 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 3).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            Dim vGL4 = (From Data In _GLV Where Data.GleisID1 = _Gleis.GleisID And Data.GleisAnschluss1 = 3).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL4
                 _Gleis.KoAbzweig = GL_Eintrag.GleisID2
             Next
@@ -309,22 +308,22 @@ Partial Public Class Tracks
             ' Connections stored with this piece on the second side are read only for connectors 0
             ' and 1. They override the Anfang and Fahrt values set above. Abzweig and KoAbzweig
             ' come only from connections where this piece is GleisID1.
-            Dim vGL5 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 0).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            Dim vGL5 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 0).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL5
                 _Gleis.Anfang = GL_Eintrag.GleisID1
             Next
 
-            Dim vGL6 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 1).Select(Function(t) New Daten_Verbindung() With {.VerbindungsID = t.VerbindungsID,
+            Dim vGL6 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 1).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
                                                                                                                           .GleisID2 = t.GleisID2,
                                                                                                                           .GleisAnschluss2 = t.GleisAnschluss2,
-                                                                                                                          .Verbindungsart_ID = t.Verbindungsart_ID})
+                                                                                                                          .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL6
                 _Gleis.Fahrt = GL_Eintrag.GleisID1
             Next

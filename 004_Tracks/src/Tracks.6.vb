@@ -393,6 +393,7 @@ Partial Public Class Tracks
         ''' Kontrolle auf unbedingt notwendige Daten
         ''' </summary>
         'notwendige Werte überprüfen, Absturz vermeiden, Tracks2.sxc
+        If DatenSatz_neu_GO.kollektorID <> 0 Then DatenSatz_neu_GO.Typ = ImmoTyp.Moko
         If DatenSatz_neu_GO.kollektorID = 0 Then FehlerText_Schreiben("Kein Kollektor in Gleisobjekt " & DatenSatz_neu_GO.gsbname)
 
         ' The record is returned even without a collector. The missing collector is only written

@@ -1,3 +1,5 @@
+Imports System.Runtime.InteropServices
+
 Partial Public Class Tracks
 
 
@@ -5,7 +7,7 @@ Partial Public Class Tracks
     Dim Gruen As Integer = 0
     Dim Blau As Integer = 0
 
-    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpSchlüsselName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpSchlüsselName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     Public Sub DannEinstellen(_Woher, _Wohin)
 
@@ -282,9 +284,8 @@ Partial Public Class Tracks
                                 _Liste_Immobilien As List(Of Daten_GO_Immobilie),
                                 _Liste_Kollektoren As List(Of Daten_Kollektor)) As Daten_Gleis
 
-        ' DS.ImmoIDX is first matched against the building ID and then replaced by the building's
-        ' ImmoIdx. After the call the field holds a different key.
-        For Each Immos In (From IM In _Liste_Immobilien Where IM.ID = DS.ImmoIDX)
+        ' DS.ImmoIDX (set by ImmoIDXuGleiszuordnen) finds the building with that ImmoIdx.
+        For Each Immos In (From IM In _Liste_Immobilien Where IM.ImmoIdx = DS.ImmoIDX)
             DS.ImmoIDX = Immos.ImmoIdx
             DS.KollektorID = Immos.kollektorID
             DS.DKWType = Immos.DKWType
@@ -311,7 +312,7 @@ Partial Public Class Tracks
         ' "Alle" is returned when no route has this number. With duplicate numbers the last match
         ' wins.
         Dim _Name As String = "Alle"
-        For Each RMName In (From RM In _Wo Where RM.NR = _RT_NR)
+        For Each RMName In (From RM In _Wo Where RM.ZugId = _RT_NR)
             _Name = RMName.name
         Next
         Return _Name

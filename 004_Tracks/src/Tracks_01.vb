@@ -124,6 +124,8 @@ Partial Public Class Tracks
         Return _Anzahl
     End Function
 
+    Private Shared ReadOnly Anschluesse() As String = {"Anfang", "Ende", "EndeAbzweig", "EndeKoAbzweig"}
+
     Public Function GL_Verbindung_Lesen(ByVal _XE As XElement, ByVal _GleisSystemID As Integer, ByVal _Index As Integer)
 
         Dim _Verbindung As New Daten_Verbindung
@@ -134,6 +136,8 @@ Partial Public Class Tracks
         _Verbindung.Anschluss1 = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleisverbindung")(_Index).@Anschluss1
         _Verbindung.GleisID2 = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleisverbindung")(_Index).@GleisID2
         _Verbindung.Anschluss2 = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleisverbindung")(_Index).@Anschluss2
+        _Verbindung.GleisAnschluss1 = Array.IndexOf(Anschluesse, _Verbindung.Anschluss1)
+        _Verbindung.GleisAnschluss2 = Array.IndexOf(Anschluesse, _Verbindung.Anschluss2)
         ' für Vererbung
         _Verbindung.SystemID = _GleisSystemID + 1 ' die Unterschiede.ClassName ergibt. Mit 1 funktioniert es hier, da es nur noch 2 System gibt.
 
