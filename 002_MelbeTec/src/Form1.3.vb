@@ -151,7 +151,7 @@ Partial Public Class Form1
             EEPAnlagenPfad = Start(1) & "\Anlagen\"
             EEPGBSPfad = Start(0) & "\TELLAVEL\"
 
-            Dim Toolbild As Bitmap = DirectCast(Image.FromFile(Start(0) & "\Tool\Toolbar2d_h.bmp "), Bitmap)
+            Dim Toolbild As Bitmap = DirectCast(Image.FromFile(Start(0) & "/Tool/Toolbar2d_h.bmp"), Bitmap)
             Dim Xpos As Integer = 0
             ' Icon n sits at x = (n - 1) * 24 in the strip, so icons 6 and 7 start at 120 and 144.
             ' Every crop is added to LST_Bilder, which gives indices 0 to 6 here, 7 to 10 from the
@@ -189,7 +189,7 @@ Partial Public Class Form1
                 End If
             Next
 
-            Toolbild = DirectCast(Image.FromFile(Start(0) & "\Tool\Menuebarc.bmp "), Bitmap)
+            Toolbild = DirectCast(Image.FromFile(Start(0) & "/Tool/Menuebarc.bmp"), Bitmap)
             Xpos = 0
             For Nr As Integer = 1 To 4
                 Dim Bereich As New Rectangle(Xpos, 0, 24, 24)
@@ -226,7 +226,7 @@ Partial Public Class Form1
                 End If
             Next
 
-            Toolbild = DirectCast(Image.FromFile(Start(0) & "\Tool\Toolbar3d_h.bmp "), Bitmap)
+            Toolbild = DirectCast(Image.FromFile(Start(0) & "/Tool/Toolbar3d_h.bmp"), Bitmap)
             Xpos = 0
             For Nr As Integer = 1 To 1
                 Dim Bereich As New Rectangle(Xpos, 0, 24, 24)
@@ -251,7 +251,7 @@ Partial Public Class Form1
 
         Dim db As New SQLite.SQLiteConnection
         Dim dc As New SQLite.SQLiteCommand
-        db.ConnectionString = "Data Source=" & Start(1) & "\categories\Models.db " & ";  Version=3; utf8encoding = True"
+        db.ConnectionString = "Data Source=" & Start(1) & "/categories/Models.db" & ";  Version=3; utf8encoding = True"
         db.Open()
         dc = db.CreateCommand
 
@@ -291,7 +291,7 @@ Partial Public Class Form1
             MsgBox(ListeTexte(126), MsgBoxStyle.Critical, ListeTexte(127))
             End
         End If
-        Dim xlDatei As XElement = XElement.Load(Start(5))
+        xlDatei = XElement.Load(Start(5))
 
         Dim farbeRand = {215, 0, 0}
         Dim farbeDefekt = {255, 50, 50}

@@ -350,7 +350,7 @@ Partial Public Class Form1
         ' This resets the cut flag. mnu_Ausschneiden relies on that and sets it to True only after
         ' calling this method.
         ausgeschnitten = False
-        EtwasKopiert(True)
+        EtwasKopiert = True
         If _ShiftGedrueckt Then _ShiftGedrueckt = False
 
     End Sub

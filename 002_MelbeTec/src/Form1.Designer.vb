@@ -705,7 +705,6 @@ Partial Class Form1
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.MenuStrip1)
-        Me.Enabled = False
         Me.Name = "Form1"
         Me.Text = "Puzzle Editor"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized

@@ -10,7 +10,7 @@ Partial Public Class Form1
     ''' Field initializers run after the base constructor and before the body of New, so these
     ''' objects already exist when InitializeComponent runs and when any event handler fires.
     ''' </summary>
-    Private MF As New MyFunc.Class1
+    Private MF As New MyFunc.EepInstallLocator
     Private MT As New Tracks.Tracks
     Private BU As New Builder.Funktionen
     ''' <summary>

@@ -1,4 +1,5 @@
 Imports Builder
+Imports System.Runtime.InteropServices
 Imports Tracks
 Imports MyFunc
 
@@ -146,21 +147,21 @@ Module Module1
     ''' terminating null. The return value is the number of characters copied, without that null.
     ''' </summary>
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
-        ByVal lpApplicationName As String, _
-        ByVal lpSchlüsselName As String, _
-        ByVal lpDefault As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpSchlüsselName As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
         ByVal lpReturnedString As String, _
         ByVal nSize As Integer, _
-        ByVal lpFileName As String) As Integer              ' lesen aus INI-Dateien
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer              ' lesen aus INI-Dateien
 
     ''' <summary>
     ''' Returns nonzero on success and zero on failure.
     ''' </summary>
     Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
-            ByVal lpApplicationName As String, _
-            ByVal lpKeyName As String, _
-            ByVal lpString As String, _
-            ByVal lpFileName As String) As Integer              ' schreiben in INI-Dateien
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+            <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer              ' schreiben in INI-Dateien
 
     Public ZoomStufe As Single = 1
 
@@ -283,6 +284,13 @@ Module Module1
         Public ID_3_V As Boolean
         Public ID_4_V As Boolean
         Public ID_5_V As Boolean
+
+        ''' <summary>
+        ''' A copy of this tag; the DKW track list is shared with the original.
+        ''' </summary>
+        Public Function Kopie() As Daten_Tag
+            Return DirectCast(MemberwiseClone(), Daten_Tag)
+        End Function
     End Class
 
     ''' <summary>
@@ -328,6 +336,20 @@ Module Module1
         Public SignalFertig As Boolean
         Public FarbeHintergrund As Color
         Public KameraName As String
+    End Class
+
+    ''' <summary>
+    ''' One icon of the palette, read from the resources by Form1_Load.
+    ''' </summary>
+    Public Class Daten_Bilder
+        Public Bild As Bitmap
+        Public Name As String
+        Public IconID As Integer
+        Public Layer As Integer
+        Public Gruppe As Integer
+        Public Position As Integer
+        Public ToolTip As String
+        Public AnzahlBeleuchtung As Integer
     End Class
 
     Public ListeZuKopieren As New List(Of Object)
@@ -686,6 +708,18 @@ Module Module1
         Form1.Focus()
     End Sub
 
+
+    ''' <summary>
+    ''' Gives each track of Liste_Gleise the name of its track style, found in ListeStile by the
+    ''' track's gsbname.
+    ''' </summary>
+    Public Sub Properties_einlesen()
+        For Each Gleis In Liste_Gleise
+            For Each Stil In ListeStile
+                If Stil.gsbName = UCase(Gleis.gsbname) Then Gleis.StilName = Stil.Name
+            Next
+        Next
+    End Sub
 
     Public ListeVerarbeitet As New List(Of Integer)
     Public ListeVerarbeitetID As New List(Of Integer)

@@ -109,7 +109,6 @@ Partial Class frm_Elemente
         Me.ClientSize = New System.Drawing.Size(289, 538)
         Me.ControlBox = False
         Me.Controls.Add(Me.TabControl1)
-        Me.Enabled = False
         Me.Name = "frm_Elemente"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False

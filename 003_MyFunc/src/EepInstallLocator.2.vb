@@ -4,6 +4,19 @@ Imports System.IO
 Partial Public Class EepInstallLocator
 
     ''' <summary>
+    ''' Starten's result split into its fields; all stay "" when no install was found.
+    ''' </summary>
+    Public Function StartNeu(ByVal Version As Integer) As Daten_Start
+        Dim Neu As New Daten_Start
+        Dim Teile() As String = Split(Starten(Version), "--##--")
+        If Teile.Length = 6 Then
+            Neu.Directory = Teile(0) : Neu.ResBase = Teile(1) : Neu.Version = Teile(2)
+            Neu.CtrlWindow = Teile(3) : Neu.Scan = Teile(4) : Neu.LastAnl = Teile(5)
+        End If
+        Return Neu
+    End Function
+
+    ''' <summary>
     ''' Version selects which registry keys are searched. Any value other than 7, 8, 9, 10, 11,
     ''' 12 or 100 matches no block and returns Nothing.
     ''' </summary>
