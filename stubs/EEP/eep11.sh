@@ -29,7 +29,8 @@ start)
 EOF
     if ! pgrep -x EEP11 >/dev/null; then
         cp "$(command -v sleep)" "$EEP_HOME/EEP11"
-        nohup "$EEP_HOME/EEP11" infinity >/dev/null 2>&1 &
+        # The wrapping shell reaps EEP11 when it is stopped, so no zombie named EEP11 remains.
+        nohup bash -c '"$0" infinity; true' "$EEP_HOME/EEP11" >/dev/null 2>&1 &
     fi
     ;;
 stop)

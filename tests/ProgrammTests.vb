@@ -1,0 +1,33 @@
+''' <summary>
+''' The program's jobs, each run by Oberflaeche.Kind in its own process on the EEP stand-in.
+''' </summary>
+<Collection("EEP")>
+Public Class ProgrammTests
+
+    <Theory>
+    <InlineData("Start")>
+    Public Sub Ablauf(Name As String)
+        EEP("start")
+        Dim Ergebnis = Kind(Name)
+        Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub Start_ohne_EEP_Installation_endet_mit_Meldung()
+        Dim Leer = Path.Combine(EEP_Home, "leer")
+        Directory.CreateDirectory(Leer)
+        Dim Ergebnis = Kind("Start_Fehler", Leer)
+        Assert.Contains("DIALOG Hinweis", Ergebnis.Item2)
+        Assert.DoesNotContain("GESTARTET", Ergebnis.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub Start_ohne_laufendes_EEP_endet_mit_Meldung()
+        EEP("start")
+        EEP("stop")
+        Dim Ergebnis = Kind("Start_Fehler")
+        Assert.Contains("DIALOG Fehler", Ergebnis.Item2)
+        Assert.DoesNotContain("GESTARTET", Ergebnis.Item2)
+    End Sub
+
+End Class
