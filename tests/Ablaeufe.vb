@@ -84,4 +84,177 @@ Public Module Ablaeufe
 
 #End Region
 
+#Region "Kacheln bearbeiten"
+
+    Public Sub Neues_Stellpult()
+        Starten()
+        ' A size that is no number shows a message and builds nothing; 6 x 4 then builds.
+        Antworten(Sub(Neu)
+                      Dim N = DirectCast(Neu, frm_Neu)
+                      N.txt_Spalten.Text = "sechs"
+                      Bestaetigen(DialogResult.OK)
+                      N.btn_ok.PerformClick()
+                      Assert.Equal(50, F.Panel2.Controls.Count)
+                      N.txt_Spalten.Text = "6"
+                      N.txt_Reihen.Text = "4"
+                      N.RadioButton3.Checked = True
+                      N.btn_ok.PerformClick()
+                  End Sub)
+        F.IC_Neu.PerformClick()
+        Assert.Equal(24, F.Panel2.Controls.Count)
+        Assert.Equal({6, 4}, {AnzahlSpalten, AnzahlZeilen})
+        Assert.Equal(ClsStructTELLAVEL_ID.enm_Layer.Tramways, CType(LayerWas, ClsStructTELLAVEL_ID.enm_Layer))
+        Assert.Equal(ListeTexte(137), F.txt_Layer.Text)
+    End Sub
+
+    Public Sub Kachel_waehlen_und_markieren()
+        Starten()
+        Druecken(Kachel(3, 2))
+        Assert.Equal({3, 2}, {AktuellePositionX, AktuellePositionY})
+        Assert.Equal(Color.AliceBlue, Kachel(3, 2).BackColor)
+        Assert.True(F.IC_Kopieren.Enabled And F.mnu_Einfügen.Enabled)
+        ' Shift marks red and keeps the current tile; the right button opens the tile menu.
+        _ShiftGedrueckt = True
+        Druecken(Kachel(5, 5))
+        Assert.Equal(Color.Red, Kachel(5, 5).BackColor)
+        Assert.Equal({3, 2}, {AktuellePositionX, AktuellePositionY})
+        _ShiftGedrueckt = False
+        Druecken(Kachel(4, 4), MouseButtons.Right)
+        Assert.True(F.ctx_Menue_1.Visible)
+        Assert.Equal({4, 4}, {AktuellePositionX, AktuellePositionY})
+    End Sub
+
+    Public Sub Icons_setzen()
+        Starten()
+        Setzen(0, 1, 2, 2)
+        Dim T = Kachel(2, 2).Tag
+        Assert.Equal(1, T.ICON_1)
+        Assert.Same(ListeBilder.First(Function(b) b.IconID = 1).Bild, T.IMG_1)
+        Assert.Equal(Color.LightPink, T.FarbeHintergrund)
+        Assert.True(PuzzleVeraendert)
+        ' The signal goes into the slot marked in the info window, with that slot's image.
+        IconWaehlen(2, 26)
+        _Info_Was_Sig = 2
+        Global.MelbeTec.My.MyProject.Forms.frm_Elemente.TabControl1_Click(Nothing, Nothing)
+        Druecken(Kachel(2, 2))
+        Assert.Equal({1, 0, 26, 0}, {T.ICON_1, T.ICON_2, T.ICON_3, T.ICON_4})
+        Assert.Same(ListeBilderSignale.First(Function(b) b.Name = "_26_20").Bild, T.IMG_3)
+        Setzen(3, 36, 4, 1)
+        Assert.Equal(36, Kachel(4, 1).Tag.ICON_5)
+        Assert.NotNull(Kachel(4, 1).BackgroundImage)
+    End Sub
+
+    Public Sub Spalten_und_Zeilen()
+        Starten()
+        Setzen(0, 1, 3, 2)
+        Druecken(Kachel(2, 2))
+        F.mnu_Spalte.PerformClick()
+        Assert.Equal(11, AnzahlSpalten)
+        Assert.Equal(55, F.Panel2.Controls.Count)
+        Assert.Equal(1, Kachel(4, 2).Tag.ICON_1)
+        Assert.Equal(0, Kachel(3, 2).Tag.ICON_1)
+        Druecken(Kachel(3, 2))
+        Bestaetigen()
+        F.mnu_mS_Loeschen.PerformClick()
+        Assert.Equal(10, AnzahlSpalten)
+        Assert.Equal(1, Kachel(3, 2).Tag.ICON_1)
+        Assert.Equal(Kachel(3, 2).Location, New Point(F.PosBerechnen(3, GroesseX, 1), F.PosBerechnen(2, GroesseY, 1)))
+
+        Druecken(Kachel(3, 1))
+        F.mnu_Reihe.PerformClick()
+        Assert.Equal(6, AnzahlZeilen)
+        Assert.Equal(1, Kachel(3, 3).Tag.ICON_1)
+        Druecken(Kachel(5, 2))
+        Bestaetigen()
+        F.mnu_mR_loeschen.PerformClick()
+        Assert.Equal(5, AnzahlZeilen)
+        Assert.Equal(1, Kachel(3, 2).Tag.ICON_1)
+    End Sub
+
+    Public Sub Zeilen_Minimum()
+        Starten()
+        Antworten(Sub(Neu)
+                      DirectCast(Neu, frm_Neu).txt_Reihen.Text = "3"
+                      DirectCast(Neu, frm_Neu).btn_ok.PerformClick()
+                  End Sub)
+        F.IC_Neu.PerformClick()
+        Bestaetigen(DialogResult.OK)
+        F.mnu_mR_loeschen.PerformClick()
+        Assert.Equal(3, AnzahlZeilen)
+        Assert.Equal(30, F.Panel2.Controls.Count)
+    End Sub
+
+    Public Sub Kopieren_und_Einfuegen()
+        Starten()
+        Setzen(0, 1, 1, 1)
+        Druecken(Kachel(1, 1))
+        F.mnu_Kopieren.PerformClick()
+        Assert.True(EtwasKopiert)
+        Druecken(Kachel(5, 3))
+        F.mnu_Einfügen.PerformClick()
+        Assert.Equal(1, Kachel(5, 3).Tag.ICON_1)
+        Assert.Equal({5, 3}, {Kachel(5, 3).Tag.Position_X, Kachel(5, 3).Tag.Position_Y})
+        Assert.Equal(1, Kachel(1, 1).Tag.ICON_1)
+        ' Several marked tiles keep their places relative to the top left one.
+        Setzen(1, 12, 2, 2)
+        _ShiftGedrueckt = True
+        Druecken(Kachel(1, 1))
+        Druecken(Kachel(2, 2))
+        F.mnu_Kopieren.PerformClick()
+        Assert.False(_ShiftGedrueckt)
+        Druecken(Kachel(7, 4))
+        F.mnu_Einfügen.PerformClick()
+        Assert.Equal({1, 12}, {Kachel(7, 4).Tag.ICON_1, Kachel(8, 5).Tag.ICON_1})
+    End Sub
+
+    Public Sub Ausschneiden_und_Loeschen()
+        Starten()
+        Setzen(0, 1, 2, 2)
+        Druecken(Kachel(2, 2))
+        F.mnu_Ausschneiden.PerformClick()
+        Druecken(Kachel(6, 3))
+        F.mnu_Einfügen.PerformClick()
+        Assert.Equal(1, Kachel(6, 3).Tag.ICON_1)
+        Assert.Equal(0, Kachel(2, 2).Tag.ICON_1)
+        Assert.Equal(Color.Silver, Kachel(2, 2).Tag.FarbeHintergrund)
+        Assert.False(EtwasKopiert)
+        _ShiftGedrueckt = True
+        Druecken(Kachel(6, 3))
+        Bestaetigen()
+        F.mnu_Loeschen.PerformClick()
+        Assert.Equal(0, Kachel(6, 3).Tag.ICON_1)
+        Assert.Null(Kachel(6, 3).Tag.IMG_1)
+    End Sub
+
+    Public Sub Zoomen()
+        Starten()
+        F.mnu_Vergroessern.PerformClick()
+        Assert.Equal(2, ZoomStufe)
+        Assert.Equal(New Size(79, 79), Kachel(1, 1).Size)
+        Assert.Equal(New Point(80, 80), Kachel(2, 2).Location)
+        F.mnu_Vergroessern.PerformClick()
+        F.mnu_Vergroessern.PerformClick()
+        Assert.Equal(3, ZoomStufe)
+        F.mnu_Verkleinern.PerformClick()
+        F.mnu_Verkleinern.PerformClick()
+        F.mnu_Verkleinern.PerformClick()
+        Assert.Equal(1, ZoomStufe)
+        Assert.Equal(New Size(39, 39), Kachel(1, 1).Size)
+    End Sub
+
+    Public Sub Tag_Wechseln_Regeln()
+        Dim Alt As New Daten_Tag With {.Position_X = 4, .Position_Y = 3, .ICON_1 = 12, .TRACK_A = 7}
+        Dim Rechts = F.TAG_Wechseln(Alt, True, True, False)
+        Dim Links = F.TAG_Wechseln(Alt, True, False, False)
+        Dim Unten = F.TAG_Wechseln(Alt, False, True, False)
+        Dim Oben = F.TAG_Wechseln(Alt, False, False, True)
+        Assert.Equal({5, 3, 3, 3, 4, 4, 4, 2}, {Rechts.Position_X, Rechts.Position_Y, Links.Position_X, Links.Position_Y,
+                                                Unten.Position_X, Unten.Position_Y, Oben.Position_X, Oben.Position_Y})
+        Assert.Equal({12, 7}, {Oben.ICON_1, Oben.TRACK_A})
+        Assert.True(Oben.Veraendert)
+        Assert.Equal({4, 3}, {Alt.Position_X, Alt.Position_Y})
+    End Sub
+
+#End Region
+
 End Module

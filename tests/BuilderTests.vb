@@ -19,9 +19,9 @@ Public Class BuilderTests
 
     <Fact>
     Public Sub Language_Datei_Lesen_endet_an_erster_Luecke()
-        Dim Datei = IniDatei("[Text]" & vbCrLf & "M0=Null" & vbCrLf & "M1=Eins" & vbCrLf & "M3=Drei" & vbCrLf)
+        Dim Datei = IniDatei("[Text]" & vbCrLf & "M0=Null" & vbCrLf & "M1=Straße" & vbCrLf & "M3=Drei" & vbCrLf)
         Dim Liste = New Funktionen().Language_Datei_Lesen(Datei)
-        Assert.Equal({"Null", "Eins"}, Liste)
+        Assert.Equal({"Null", "Straße"}, Liste)
     End Sub
 
     <Fact>

@@ -6,6 +6,15 @@ Public Class ProgrammTests
 
     <Theory>
     <InlineData("Start")>
+    <InlineData("Neues_Stellpult")>
+    <InlineData("Kachel_waehlen_und_markieren")>
+    <InlineData("Icons_setzen")>
+    <InlineData("Spalten_und_Zeilen")>
+    <InlineData("Zeilen_Minimum")>
+    <InlineData("Kopieren_und_Einfuegen")>
+    <InlineData("Ausschneiden_und_Loeschen")>
+    <InlineData("Zoomen")>
+    <InlineData("Tag_Wechseln_Regeln")>
     Public Sub Ablauf(Name As String)
         EEP("start")
         Dim Ergebnis = Kind(Name)

@@ -169,11 +169,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub mnu_Vergroessern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_Vergroessern.Click
-        IC_Vergroessern.PerformClick()
+        If IC_Vergroessern.Enabled Then IC_Vergroessern.PerformClick()
     End Sub
 
     Private Sub mnu_Verkleinern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_Verkleinern.Click
-        IC_Verkleinern.PerformClick()
+        If IC_Verkleinern.Enabled Then IC_Verkleinern.PerformClick()
     End Sub
 
 #End Region

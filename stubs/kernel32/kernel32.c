@@ -2,7 +2,8 @@
  * WritePrivateProfileStringA) that the projects declare with Lib "kernel32". Built as
  * libkernel32.so next to the program, where Mono's Declare finds it. Windows behaviour kept:
  * section and key names case-insensitive, values trimmed and one pair of quotes dropped,
- * default when missing, return value = characters copied, buffer cut at nSize-1,
+ * default when missing, return value = characters copied (UTF-8, as Mono passes strings),
+ * buffer cut at nSize-1,
  * a NULL key deletes the section, a NULL value deletes the key, new sections and keys
  * appended, backslash paths accepted. */
 #include <ctype.h>
@@ -94,10 +95,14 @@ int GetPrivateProfileStringA(const char *abschnitt, const char *schluessel, cons
     size_t n; const char *s = trim(wert ? wert : (vorgabe ? vorgabe : ""), &n);
     if (wert && n >= 2 && (s[0] == '"' || s[0] == '\'') && s[n - 1] == s[0]) { s++; n -= 2; }
     if (n > (size_t)groesse - 1) n = groesse - 1;
+    while (n > 0 && n < strlen(s) && (s[n] & 0xC0) == 0x80) n--;  /* no cut inside a character */
     memcpy(puffer, s, n);
     puffer[n] = 0;
+    /* Mono hands strings over as UTF-8: the caller counts characters, not bytes. */
+    int zeichen = 0;
+    for (size_t i = 0; i < n; i++) if ((puffer[i] & 0xC0) != 0x80) zeichen++;
     datei_frei(&d);
-    return (int)n;
+    return zeichen;
 }
 
 int WritePrivateProfileStringA(const char *abschnitt, const char *schluessel, const char *wert,
