@@ -257,4 +257,186 @@ Public Module Ablaeufe
 
 #End Region
 
+#Region "Zuordnung"
+
+    ''' <summary>
+    ''' Fills the assignment dialog once it is open: tracks A to D (Was 1) and the choice below
+    ''' them, then OK.
+    ''' </summary>
+    Private Sub Eingeben(Auswahl As String, ParamArray Gleise() As String)
+        Antworten(Sub(Dialog)
+                      Dim G = DirectCast(Dialog, frm_Gleisvergabe)
+                      Console.WriteLine("ANGEBOTEN " & String.Join("|", G.cbo_Auswahl.Items.Cast(Of String)))
+                      Dim Felder = {G.cbo_A, G.cbo_B, G.cbo_C, G.cbo_D}
+                      For i As Integer = 0 To Gleise.Length - 1
+                          Felder(i).Text = Gleise(i)
+                      Next
+                      G.cbo_Auswahl.Text = Auswahl
+                      G.btn_OK.PerformClick()
+                  End Sub)
+    End Sub
+
+    Public Sub Gleise_zuordnen()
+        Starten()
+        Setzen(1, 12, 2, 2)
+        Dim T = Kachel(2, 2).Tag
+        Eingeben("3 (2)", "1", "3", "4")
+        Zuordnen(2, 1)
+        Assert.Equal({1, 3, 4, 0, 3}, {T.TRACK_A, T.TRACK_B, T.TRACK_C, T.TRACK_D, T.Switch})
+        ' Switch 3 lies on track 2, whose Fahrt is 3 and Abzweig 4.
+        Assert.Equal({"B-", "A-"}, {T.SwitchSet_A, T.SwitchSet_B})
+        Assert.Equal(Color.Silver, T.FarbeHintergrund)
+        Dim Info = Global.MelbeTec.My.MyProject.Forms.frm_Info
+        Assert.Equal("1/3/4/0" & vbCrLf & "W 3", Info.lbl_E1.Text)
+        Assert.True(Info.Visible)
+    End Sub
+
+    Public Sub Signal_zuordnen()
+        Starten()
+        Setzen(2, 26, 3, 1)
+        Assert.Equal(Color.LightPink, Kachel(3, 1).Tag.FarbeHintergrund)
+        Eingeben("7 \Signale\Hauptsignal.3dm")
+        Zuordnen(3, 2)
+        Assert.Equal(7, Kachel(3, 1).Tag.ID_2)
+        Assert.Equal(Color.Silver, Kachel(3, 1).Tag.FarbeHintergrund)
+    End Sub
+
+    Public Sub Kamera_zuordnen()
+        Starten()
+        Setzen(3, 36, 4, 4)
+        Eingeben("Bahnhof")
+        Zuordnen(4, 5)
+        Assert.Equal("Bahnhof", Kachel(4, 4).Tag.KameraName)
+        Assert.Equal("Bahnhof", Global.MelbeTec.My.MyProject.Forms.frm_Info.lbl_Kamera_Name.Text)
+        Assert.Equal(Color.Silver, Kachel(4, 4).Tag.FarbeHintergrund)
+    End Sub
+
+    Public Sub Zuordnung_abbrechen()
+        Starten()
+        Setzen(0, 1, 2, 3)
+        Antworten(Sub(Dialog)
+                      DirectCast(Dialog, frm_Gleisvergabe).cbo_A.Text = "1"
+                      DirectCast(Dialog, frm_Gleisvergabe).btn_Abbrechen.PerformClick()
+                  End Sub)
+        Zuordnen(1, 1)
+        Assert.Equal(0, Kachel(2, 3).Tag.TRACK_A)
+        Assert.Equal(Color.LightPink, Kachel(2, 3).Tag.FarbeHintergrund)
+        Assert.False(Abgebrochen)
+    End Sub
+
+    Public Sub Zuordnung_loeschen()
+        Starten()
+        Setzen(0, 1, 5, 2)
+        Eingeben("0", "1", "2")
+        Zuordnen(1, 1)
+        Assert.Equal(Color.Silver, Kachel(5, 2).Tag.FarbeHintergrund)
+        PuzzleVeraendert = False
+        F.mnu_Zuordnung_loeschen.PerformClick()
+        Assert.Equal({0, 0}, {Kachel(5, 2).Tag.TRACK_A, Kachel(5, 2).Tag.TRACK_B})
+        Assert.Equal(Color.LightPink, Kachel(5, 2).Tag.FarbeHintergrund)
+        Assert.True(PuzzleVeraendert)
+    End Sub
+
+    Public Sub Zuordnung_Regeln()
+        Starten()
+        Dim Gleis As New Daten_Tag With {.ICON_1 = 1, .TRACK_A = 5}
+        Assert.False(F.Komplett_Zugeordnet(Gleis, True, 0))
+        Gleis.TRACK_B = 6
+        Assert.True(F.Komplett_Zugeordnet(Gleis, True, 0))
+        Dim Weiche As New Daten_Tag With {.ICON_1 = 12, .TRACK_A = 1, .TRACK_B = 3, .TRACK_C = 4}
+        Assert.False(F.Komplett_Zugeordnet(Weiche, True, 0))
+        Weiche.Switch = 3
+        Assert.True(F.Komplett_Zugeordnet(Weiche, True, 0))
+        Dim Signal As New Daten_Tag With {.ICON_3 = 26}
+        Assert.False(F.Komplett_Zugeordnet(Signal, False, 2))
+        Signal.ID_3 = 7
+        Assert.True(F.Komplett_Zugeordnet(Signal, False, 2))
+        Assert.False(F.Komplett_Zugeordnet(Signal, False, 1))
+        Assert.False(F.Komplett_Zugeordnet(New Daten_Tag, True, 0))
+        Assert.True(F.Komplett_Zugeordnet(New Daten_Tag With {.ICON_5 = 36, .KameraName = "Bahnhof"}, False, 4))
+        Assert.False(F.Komplett_Zugeordnet(New Daten_Tag With {.ICON_5 = 1000, .KameraName = "Bahnhof"}, False, 4))
+        Assert.True(F.Komplett_Zugeordnet(New Daten_Tag With {.ICON_5 = 1000, .ID_2 = 21}, False, 4))
+
+        ' Switch sets: the order of the chosen tracks decides, icons 24/25 follow Verdreht.
+        Assert.Equal({"-C", "-B", "", ""}, F.SwitchSetZuordnen(40, False, 3, 1, 3, 4, 0))
+        Assert.Equal({"-B", "-C", "", ""}, F.SwitchSetZuordnen(40, False, 3, 1, 4, 3, 0))
+        Assert.Equal({"", "", "", ""}, F.SwitchSetZuordnen(40, False, 3, 1, 5, 4, 0))
+        Assert.Equal({"BC", "BD", "AD", "AC"}, F.SwitchSetZuordnen(24, False, 3, 0, 0, 0, 0))
+        Verdreht = True
+        Assert.Equal({"AD", "BD", "BC", "AC"}, F.SwitchSetZuordnen(24, True, 3, 0, 0, 0, 0))
+        Assert.Empty(F.SwitchSetZuordnen(40, False, 99, 1, 3, 4, 0))
+    End Sub
+
+#End Region
+
+#Region "Speichern, Öffnen, Beenden"
+
+    Private ReadOnly Datei As String = Path.Combine(Environment.GetEnvironmentVariable("EEP_HOME"), "TELLAVEL", "Test.ini")
+
+    ''' <summary>
+    ''' A track tile with tracks and switch, a signal, the gap tile with a camera and an
+    ''' end-of-track tile with its ID, placed with the program's handlers.
+    ''' </summary>
+    Private Sub Stellpult_bauen()
+        Setzen(1, 12, 1, 1)
+        With Kachel(1, 1).Tag
+            .TRACK_A = 1 : .TRACK_B = 3 : .TRACK_C = 4 : .Switch = 3 : .SwitchSet_A = "B-" : .SwitchSet_B = "A-"
+        End With
+        Setzen(2, 26, 1, 1)
+        Kachel(1, 1).Tag.ID_2 = 7
+        Setzen(3, 36, 2, 1)
+        Kachel(2, 1).Tag.KameraName = "Bahnhof"
+        Setzen(3, 1001, 3, 2)
+        Kachel(3, 2).Tag.ID_2 = 21
+    End Sub
+
+    Public Sub Speichern_und_Oeffnen()
+        Starten()
+        Stellpult_bauen()
+        If File.Exists(Datei) Then File.Delete(Datei)
+        AnlagenNameInklPfad = Datei
+        F.mnu_Speichern.PerformClick()
+        Assert.False(PuzzleVeraendert)
+        Assert.Equal("MelbeTec - RESOURCEN/ANLAGEN/DEMO.ANL3 - Test.ini", F.Text)
+        Dim Text = File.ReadAllText(Datei)
+        For Each Zeile In {"[TELLAVEL]", "Size=10,5", "Layer=1", "[1,1]", "Icons=12,26,0,0", "TracksA=1", "TracksC=4",
+                           "Signals=7,0,0", "Switch=3", "SwitchSet=B-,A-,,", "[2,1]", "Icons=36,0,0,0", "Camera=Bahnhof",
+                           "[3,2]", "Icons=0,38,0,0", "Signals=21,0,0"}
+            Assert.Contains(Zeile & vbCrLf, Text)
+        Next
+        Assert.DoesNotContain("[5,5]", Text)
+
+        DateiWaehlen(Datei)
+        F.mnu_Oeffnen.PerformClick()
+        Dim T1 = Kachel(1, 1).Tag, T2 = Kachel(2, 1).Tag, T3 = Kachel(3, 2).Tag
+        Assert.Equal({12, 26, 1, 3, 4, 3, 7}, {T1.ICON_1, T1.ICON_2, T1.TRACK_A, T1.TRACK_B, T1.TRACK_C, T1.Switch, T1.ID_2})
+        Assert.Equal({"B-", "A-"}, {T1.SwitchSet_A, T1.SwitchSet_B})
+        Assert.Equal(36, T2.ICON_5)
+        Assert.Equal("Bahnhof", T2.KameraName)
+        Assert.Equal({1001, 21}, {T3.ICON_5, T3.ID_2})
+        Assert.Equal(Color.Silver, T1.FarbeHintergrund)
+        Assert.Equal(50, F.Panel2.Controls.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Exit with changes asks (message 8) and saves on Yes; the program ends inside.
+    ''' </summary>
+    Public Sub Beenden_Ja()
+        Starten()
+        Setzen(0, 1, 2, 2)
+        AnlagenNameInklPfad = Datei
+        Bestaetigen(DialogResult.Yes)
+        F.mnu_Beenden.PerformClick()
+    End Sub
+
+    Public Sub Beenden_Nein()
+        Starten()
+        Setzen(0, 1, 2, 2)
+        AnlagenNameInklPfad = Datei
+        Bestaetigen(DialogResult.No)
+        F.mnu_Beenden.PerformClick()
+    End Sub
+
+#End Region
+
 End Module

@@ -15,10 +15,31 @@ Public Class ProgrammTests
     <InlineData("Ausschneiden_und_Loeschen")>
     <InlineData("Zoomen")>
     <InlineData("Tag_Wechseln_Regeln")>
+    <InlineData("Gleise_zuordnen")>
+    <InlineData("Signal_zuordnen")>
+    <InlineData("Kamera_zuordnen")>
+    <InlineData("Zuordnung_abbrechen")>
+    <InlineData("Zuordnung_loeschen")>
+    <InlineData("Zuordnung_Regeln")>
+    <InlineData("Speichern_und_Oeffnen")>
     Public Sub Ablauf(Name As String)
         EEP("start")
         Dim Ergebnis = Kind(Name)
         Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
+    End Sub
+
+    <Theory>
+    <InlineData("Beenden_Ja", True)>
+    <InlineData("Beenden_Nein", False)>
+    Public Sub Beenden_fragt_nach_dem_Speichern(Name As String, Gespeichert As Boolean)
+        EEP("start")
+        Dim Datei = Path.Combine(EEP_Home, "TELLAVEL", "Test.ini")
+        If File.Exists(Datei) Then File.Delete(Datei)
+        Dim Ergebnis = Kind(Name)
+        Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
+        Assert.Contains("DIALOG Frage", Ergebnis.Item2)
+        Assert.Equal(Gespeichert, File.Exists(Datei))
+        If Gespeichert Then Assert.Contains("[2,2]", File.ReadAllText(Datei))
     End Sub
 
     <Fact>
