@@ -183,8 +183,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub mnu_Hilfe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_Hilfe.Click
-        ' Opens the help file with whatever program is associated with .chm files.
-        Process.Start(Application.StartupPath & "\Stellpult.chm")
+        ' Opens the help file with whatever program is associated with .chm files; Mono hands a
+        ' document to that program only through the desktop's opener.
+        Dim Hilfe As String = IO.Path.Combine(Application.StartupPath, "Stellpult.chm")
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", Hilfe) Else Process.Start(Hilfe)
 
     End Sub
 #End Region
