@@ -1,10 +1,10 @@
 Public Class frm_Neu
     Private Sub btn_ok_Click(sender As Object, e As System.EventArgs) Handles btn_ok.Click
         If PuzzleVeraendert = True Then
-            ' Answering No hides the dialog and leaves the current puzzle untouched; only Yes goes
+            ' Answering No closes the dialog and leaves the current puzzle untouched; only Yes goes
             ' on to discard it.
             If MsgBox(ListeTexte(24), MsgBoxStyle.YesNo, ListeTexte(22)) = MsgBoxResult.No Then
-                Me.Hide()
+                Me.Close()
                 Exit Sub
             End If
         End If
@@ -87,7 +87,7 @@ Public Class frm_Neu
             AktuellePositionY = 1
 
             Form1.PuzzleAktualisieren(False, False, False)
-            Me.Hide()
+            Me.Close()
         End If
     End Sub
 
