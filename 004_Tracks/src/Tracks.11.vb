@@ -256,7 +256,6 @@ Partial Public Class Tracks
         Try
           Dim _X As XElement
           _X = _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex)
-          _X.Add(New XElement("Meldung"))
           ' These values are passed as objects, not through CStr, so LINQ to XML formats numbers
           ' itself, culture-invariant, and Replacer is not needed.
           _X.Add(New XElement("Meldung", New XAttribute("Position", DS.Position), _

@@ -6,9 +6,11 @@ Partial Public Class Tracks
         Return _Znr
     End Function
 
+    ''' <summary>
+    ''' Appends the error text to Fehler.log in the program's folder.
+    ''' </summary>
     Public Sub FehlerText_Schreiben(ByVal _Text As String)
-
-
+        IO.File.AppendAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Fehler.log"), Now.ToString("s") & " " & _Text & vbCrLf)
     End Sub
 
 

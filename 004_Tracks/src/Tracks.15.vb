@@ -21,7 +21,7 @@ Partial Public Class Tracks
         Dim uml As Char = String.Format("{0:0.0}", 0)(1)
         Dim Value As New Daten_KP
 
-        Value.Position = Replace(_XE.Elements("Gleissystem")(_GleisSystem).Elements("Gleis")(_Index_1).Elements("Kontakt")(_Z).@Position, ".", ",")
+        Value.Position = Replace(_XE.Elements("Gleissystem")(_GleisSystem).Elements("Gleis")(_Index_1).Elements("Kontakt")(_Z).@Position, ".", uml)
         Value.GLIndex = _Index_1
         Value.KPIndex = _Z
         Value.BereitsGeloscht = False

@@ -20,11 +20,11 @@ Partial Public Class Tracks
             ' vorhandene Werte löschen
             Try
                 Dim NewDatenAnzahl = From Liste In DS
-                            Where Liste.zuLoeschen = False Select Liste
+                            Where Liste.zuLoeschen = False And Liste.BereitsGespeichert = False Select Liste
 
                 Dim x As Integer
-                ' New attributes are numbered on from the stored RouteItems count, so existing
-                ' RouteId_n entries keep their numbers.
+                ' Only entries not yet stored are added, numbered on from the stored RouteItems
+                ' count, so existing RouteId_n entries keep their numbers.
                 x = _XE.Elements("Options").@RouteItems
                 For Each Item In NewDatenAnzahl
                     ' This is set to the full DS.Count, which includes entries marked zuLoeschen.
@@ -87,7 +87,7 @@ Partial Public Class Tracks
             ' vorhandene Werte löschen
             Try
                 Dim NewDatenAnzahl = From Liste In DS
-                            Where Liste.zuLoeschen = False Select Liste
+                            Where Liste.zuLoeschen = False And Liste.BereitsGespeichert = False Select Liste
 
                 Dim x As Integer
                 x = _XE.Elements("Options").@SoundItems

@@ -592,12 +592,23 @@ Partial Public Class Tracks
     End Sub
 
     ''' <summary>
-    ''' Always returns an empty list. There is no As clause, so callers receive it as Object.
+    ''' The track styles of the EEP installation in _EEPpfad: the rows of group 9 in its model
+    ''' catalogue Models.db, read by column position like Form1_Load does. There is no As clause,
+    ''' so callers receive it as Object.
     ''' </summary>
     Public Function ListeStileErstellen(ByVal _EEPpfad As String)
 
         Dim _ListeStile As New List(Of Daten_Stile)
-
+        Dim db As New SQLite.SQLiteConnection("Data Source=" & _EEPpfad & "/Resourcen/categories/Models.db")
+        db.Open()
+        Dim dc As SQLite.SQLiteCommand = db.CreateCommand()
+        dc.CommandText = "SELECT * FROM Models WHERE dwGrp = @Gruppe"
+        dc.Parameters.AddWithValue("@Gruppe", 9)
+        Dim dr As SQLite.SQLiteDataReader = dc.ExecuteReader()
+        While dr.Read()
+            _ListeStile.Add(New Daten_Stile With {.Name = dr.Item(1), .gsbName = UCase(dr.Item(2))})
+        End While
+        db.Close()
 
         Return _ListeStile
     End Function

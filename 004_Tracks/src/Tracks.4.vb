@@ -51,6 +51,7 @@ Partial Public Class Tracks
                 _Gleis.TrackSystemNumber = _XE.Elements("Gleissystem")(_GleisSystemID).@TrackSystemNumber
                 _Gleis.type = _XE.Elements("Gleissystem")(_GleisSystemID).@type
                 _Gleis.GleisID = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@GleisID
+                _Gleis.Index = _Index
                 _Gleis.clsid = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@clsid
                 _Gleis.data = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@data
                 _Gleis.scale = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@scale, ".", MeinDesimalzeichen)

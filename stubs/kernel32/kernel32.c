@@ -3,10 +3,12 @@
  * libkernel32.so next to the program, where Mono's Declare finds it. Windows behaviour kept:
  * section and key names case-insensitive, values trimmed and one pair of quotes dropped,
  * default when missing, return value = characters copied (UTF-8, as Mono passes strings),
- * buffer cut at nSize-1,
+ * buffer cut at nSize-1, file names without regard to case,
  * a NULL key deletes the section, a NULL value deletes the key, new sections and keys
  * appended, backslash paths accepted. */
 #include <ctype.h>
+#include <dirent.h>
+#include <sys/stat.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -14,10 +16,29 @@
 
 typedef struct { char **zeilen; int anzahl; } Datei;
 
+/* Backslashes become slashes, and each part of the path that does not exist as written is
+ * matched without regard to case, as Windows file names are. */
 static char *pfad_wandeln(const char *pfad) {
     char *p = strdup(pfad);
     for (char *c = p; *c; c++) if (*c == '\\') *c = '/';
-    return p;
+    struct stat st;
+    if (stat(p, &st) == 0) return p;
+    char *ergebnis = calloc(strlen(p) + 2, 1);
+    char *rest = p;
+    if (*rest == '/') { strcpy(ergebnis, "/"); rest++; }
+    for (char *teil = strtok(rest, "/"); teil; teil = strtok(NULL, "/")) {
+        size_t laenge = strlen(ergebnis);
+        DIR *ordner = opendir(laenge ? ergebnis : ".");
+        struct dirent *e;
+        const char *name = teil;
+        while (ordner && (e = readdir(ordner)))
+            if (strcasecmp(e->d_name, teil) == 0) { name = e->d_name; if (!strcmp(name, teil)) break; }
+        if (laenge && ergebnis[laenge - 1] != '/') strcat(ergebnis, "/");
+        strcat(ergebnis, name);
+        if (ordner) closedir(ordner);
+    }
+    free(p);
+    return ergebnis;
 }
 
 static void datei_lesen(const char *pfad, Datei *d) {
