@@ -44,9 +44,10 @@ Friend Module TracksAnlage
                        </Gleis>
                        <Gleisverbindung GleisID1="1" Anschluss1="Ende" GleisID2="2" Anschluss2="Anfang"/>
                    </Gleissystem>
-                   <Gebaeudesammlung GebaudesammlungID="2">
+                   <Gebaeudesammlung GebaudesammlungID="1">
                        <Immobile gsbname="\Immobilien\Haus.3dm" ImmoIdx="4" kollektorID="0" Key_Id="11" Smoke="0" Fire="0" Light="1" Swim="0"
-                           DisableShadow="0" DKWType="0" weichenstellung="0" TipTxt="" TipBGCR="1" TipBGCG="1" TipBGCB="1" Progress="0" Duration="0">
+                           DisableShadow="0" DKWType="0" weichenstellung="0" TipTxt="" TipBGCR="1" TipBGCG="1" TipBGCB="1" Progress="0" Duration="0"
+                           TreeShake="0" ITRadius="0" u1="0" u2="0">
                            <%= Dreibein(2500, 1000) %>
                        </Immobile>
                        <Immobile gsbname="\Gleisobjekte\DKW.3dm" ImmoIdx="5" kollektorID="9" Key_Id="12" Smoke="0" Fire="0" Light="0" Swim="0"

@@ -225,7 +225,7 @@ Partial Public Class EepInstallLocator
 
 
             ' A leading NUL means the viewer returned no axis name for this index.
-            If Namen.StartsWith(vbNullChar) = True Then
+            If Namen.StartsWith(vbNullChar, StringComparison.Ordinal) = True Then
                 Exit For
             End If
 

@@ -200,7 +200,7 @@ Partial Public Class EepInstallLocator
 
                 F3 = 0
                 Result2 = Woher.GetEEPAxisInfo(F2, tk, F3)
-                If tk.StartsWith(vbNullChar) Then Exit Do
+                If tk.StartsWith(vbNullChar, StringComparison.Ordinal) Then Exit Do
                 ' Strips null-plus-padding pairs, then any remaining padding.
                 tk = tk.Replace(vbNullChar & "#", "") : tk = tk.Replace("#", "")
 
@@ -235,7 +235,7 @@ Partial Public Class EepInstallLocator
                         Exit Do
                     End Try
 
-                    If FF.StartsWith(vbNullChar) Then Exit Do
+                    If FF.StartsWith(vbNullChar, StringComparison.Ordinal) Then Exit Do
                     FF = FF.Replace(vbNullChar & "#", "") : FF = FF.Replace("#", "")
                     ' Names starting with "_" or "Basis" are left out.
                     If FF.StartsWith("_") = False Then

@@ -304,7 +304,7 @@ Partial Public Class Tracks
                                 Dim IsAxisNameSet As Boolean = False
                                 ' A name from GetEEPAxisInfo is added with that id and with no
                                 ' duplicate check.
-                                If Not AchsenNameB.StartsWith(vbNullChar) Then
+                                If Not AchsenNameB.StartsWith(vbNullChar, StringComparison.Ordinal) Then
                                     ' The null+'#' pair is removed first, then the remaining '#',
                                     ' then the null characters.
                                     AchsenNameB = AchsenNameB.Replace(vbNullChar & "#", "")
@@ -322,7 +322,7 @@ Partial Public Class Tracks
                                     Dim _GetAxisInfoB As Boolean = .GetAxisInfo(ir, iAxisName, fAxisValMin, fAxisValMax)
                                     Dim Pruefung_IST_Ok As Boolean = False
                                     ' Names that start with "_" or "Basis" are not listed as axes.
-                                    If Not iAxisName.StartsWith(vbNullChar) And Not iAxisName.StartsWith("_") And Not iAxisName.StartsWith("Basis") Then
+                                    If Not iAxisName.StartsWith(vbNullChar, StringComparison.Ordinal) And Not iAxisName.StartsWith("_") And Not iAxisName.StartsWith("Basis") Then
                                         Pruefung_IST_Ok = True
                                     End If
                                     If Pruefung_IST_Ok = True Then
