@@ -187,7 +187,7 @@ Partial Public Class EepInstallLocator
         Return System.Text.Encoding.Default.GetString(decbuff)
     End Function
     Public Sub UmlauteUmbenennen(ByVal Categories As String, ByVal ResourcenPfad As String)
-        Dim DB_Pfad As String = Categories & "\Models.db"
+        Dim DB_Pfad As String = Categories & "/Models.db"
         Dim SQL_Categories As New SQLite.SQLiteConnection
         Dim SQL_Command As New SQLite.SQLiteCommand
 

@@ -172,7 +172,7 @@ Partial Public Class EepInstallLocator
             Dim mySQLConnection As New SQLiteConnection
             Dim mySQLcmd As New SQLiteCommand
 
-            mySQLConnection.ConnectionString = "Data Source=" & EEP_Kategorie_Pfad & "\Models.db;useutf16encoding = True"
+            mySQLConnection.ConnectionString = "Data Source=" & EEP_Kategorie_Pfad & "/Models.db;useutf16encoding = True"
             mySQLConnection.Open()
 
             mySQLcmd = mySQLConnection.CreateCommand()
