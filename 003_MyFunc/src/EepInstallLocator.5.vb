@@ -239,15 +239,15 @@ Partial Public Class EepInstallLocator
 
                     ' LIKE treats "_" and "%" in the stored path as wildcards and ignores
                     ' ASCII case, so rows other than the one being repaired can match.
-                    SQL_Command.CommandText = "UPDATE DB_KAT SET sPath = @Neu WHERE sPath LIKE @Alt"
-                    SQL_Command.Parameters.Clear()
-                    SQL_Command.Parameters.AddWithValue("@Neu", Temp(1))
-                    SQL_Command.Parameters.AddWithValue("@Alt", Original)
-                    SQL_Command.ExecuteNonQuery()
-
                     SQL_Command.CommandText = "UPDATE DB_KAT SET sbPfad = @Neu WHERE sPath LIKE @Alt"
                     SQL_Command.Parameters.Clear()
                     SQL_Command.Parameters.AddWithValue("@Neu", Dateiname)
+                    SQL_Command.Parameters.AddWithValue("@Alt", Original)
+                    SQL_Command.ExecuteNonQuery()
+
+                    SQL_Command.CommandText = "UPDATE DB_KAT SET sPath = @Neu WHERE sPath LIKE @Alt"
+                    SQL_Command.Parameters.Clear()
+                    SQL_Command.Parameters.AddWithValue("@Neu", Temp(1))
                     SQL_Command.Parameters.AddWithValue("@Alt", Original)
                     SQL_Command.ExecuteNonQuery()
 
