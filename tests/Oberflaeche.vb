@@ -24,6 +24,7 @@ Public Module Oberflaeche
         Dim Info As New ProcessStartInfo(Programm, Argumente) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Info.EnvironmentVariables("EEP_HOME") = EEP_Home
         Info.EnvironmentVariables("MONO_REGISTRY_PATH") = If(RegistryPfad, Registry)
+        If RegistryPfad IsNot Nothing Then Info.EnvironmentVariables("HOME") = RegistryPfad
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
         Directory.CreateDirectory(EEP_Home)
         Info.WorkingDirectory = EEP_Home
@@ -51,7 +52,8 @@ Public Module Oberflaeche
     <STAThread>
     Public Sub Main(Argumente() As String)
         Try
-            GetType(Ablaeufe).GetMethod(Argumente(0)).Invoke(Nothing, Nothing)
+            Dim Methode = If(GetType(Ablaeufe).GetMethod(Argumente(0)), GetType(Registrierung).GetMethod(Argumente(0)))
+            Methode.Invoke(Nothing, Nothing)
         Catch ex As TargetInvocationException
             Console.WriteLine(ex.InnerException.ToString())
             Environment.Exit(1)

@@ -67,9 +67,9 @@ Partial Public Class EepInstallLocator
             ' missing value reads as the default 0 and triggers seeding. Stored text that is not
             ' numeric throws and ends this branch.
             If k1 = 0 Then
-                ' With RegistryValueKind.String the number is stored as its decimal text, which
-                ' Mid below reads character by character.
-                Registry1.SetValue("K1", 5897192658459, Microsoft.Win32.RegistryValueKind.String)
+                ' The number is stored as its decimal text (written as a string, which Mono's registry
+                ' also takes), and Mid below reads it character by character.
+                Registry1.SetValue("K1", "5897192658459", Microsoft.Win32.RegistryValueKind.String)
                 k1 = Registry1.GetValue("K1", 0).ToString
             End If
 
@@ -80,7 +80,7 @@ Partial Public Class EepInstallLocator
 
             k2 = Registry1.GetValue("K2", 0).ToString ' K2 ist fest! --> wird nicht gelöscht!!!!
             If k2 = 0 Then
-                Registry1.SetValue("K2", 1789842384725, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K2", "1789842384725", Microsoft.Win32.RegistryValueKind.String)
                 k2 = Registry1.GetValue("K2", 0).ToString
             End If
 
@@ -89,7 +89,7 @@ Partial Public Class EepInstallLocator
                 ' character reflects the registered state. This happens only for the key matching
                 ' Version; the keys of other versions keep their stored value.
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K2", 1789242384725, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K2", "1789242384725", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k2 = Registry1.GetValue("K2", 0).ToString
@@ -123,13 +123,13 @@ Partial Public Class EepInstallLocator
             ' is read; otherwise only the fifth character is kept.
             k3 = Registry1.GetValue("K3", 0).ToString
             If k3 = 0 Then
-                Registry1.SetValue("K3", 4546976713458, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K3", "4546976713458", Microsoft.Win32.RegistryValueKind.String)
                 k3 = Registry1.GetValue("K3", 0).ToString
             End If
 
             If Version = 3 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K3", 4546376713458, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K3", "4546376713458", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k3 = Registry1.GetValue("K3", 0).ToString
@@ -153,13 +153,13 @@ Partial Public Class EepInstallLocator
 
             k4 = Registry1.GetValue("K4", 0).ToString
             If k4 = 0 Then
-                Registry1.SetValue("K4", 6451765113574, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K4", "6451765113574", Microsoft.Win32.RegistryValueKind.String)
                 k4 = Registry1.GetValue("K4", 0).ToString
             End If
 
             If Version = 4 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K4", 6451465113574, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K4", "6451465113574", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k4 = Registry1.GetValue("K4", 0).ToString
@@ -182,13 +182,13 @@ Partial Public Class EepInstallLocator
 
             k5 = Registry1.GetValue("K5", 0).ToString
             If k5 = 0 Then
-                Registry1.SetValue("K5", 8412321412452, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K5", "8412321412452", Microsoft.Win32.RegistryValueKind.String)
                 k5 = Registry1.GetValue("K5", 0).ToString
             End If
 
             If Version = 5 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K5", 8412521412452, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K5", "8412521412452", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k5 = Registry1.GetValue("K5", 0).ToString
@@ -211,13 +211,13 @@ Partial Public Class EepInstallLocator
 
             k6 = Registry1.GetValue("K6", 0).ToString
             If k6 = 0 Then
-                Registry1.SetValue("K6", 4512445195135, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K6", "4512445195135", Microsoft.Win32.RegistryValueKind.String)
                 k6 = Registry1.GetValue("K6", 0).ToString
             End If
 
             If Version = 6 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K6", 4512645195135, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K6", "4512645195135", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k6 = Registry1.GetValue("K6", 0).ToString
@@ -240,13 +240,13 @@ Partial Public Class EepInstallLocator
 
             k7 = Registry1.GetValue("K7", 0).ToString
             If k7 = 0 Then
-                Registry1.SetValue("K7", 1942165742313, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K7", "1942165742313", Microsoft.Win32.RegistryValueKind.String)
                 k7 = Registry1.GetValue("K7", 0).ToString
             End If
 
             If Version = 7 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K7", 1942765742313, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K7", "1942765742313", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k7 = Registry1.GetValue("K7", 0).ToString
@@ -269,13 +269,13 @@ Partial Public Class EepInstallLocator
 
             k8 = Registry1.GetValue("K8", 0).ToString
             If k8 = 0 Then
-                Registry1.SetValue("K8", 94522154621090, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K8", "94522154621090", Microsoft.Win32.RegistryValueKind.String)
                 k8 = Registry1.GetValue("K8", 0).ToString
             End If
 
             If Version = 8 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K8", 94528154621090, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K8", "94528154621090", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k8 = Registry1.GetValue("K8", 0).ToString
@@ -298,13 +298,13 @@ Partial Public Class EepInstallLocator
 
             k9 = Registry1.GetValue("K9", 0).ToString
             If k9 = 0 Then
-                Registry1.SetValue("K9", 65842154154534, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K9", "65842154154534", Microsoft.Win32.RegistryValueKind.String)
                 k9 = Registry1.GetValue("K9", 0).ToString
             End If
 
             If Version = 9 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K9", 65849154154534, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K9", "65849154154534", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k9 = Registry1.GetValue("K9", 0).ToString
@@ -327,7 +327,7 @@ Partial Public Class EepInstallLocator
 
             k10 = Registry1.GetValue("K10", 0).ToString
             If k10 = 0 Then
-                Registry1.SetValue("K10", 98520216543521, Microsoft.Win32.RegistryValueKind.String)
+                Registry1.SetValue("K10", "98520216543521", Microsoft.Win32.RegistryValueKind.String)
                 k10 = Registry1.GetValue("K10", 0).ToString
             End If
 
@@ -335,7 +335,7 @@ Partial Public Class EepInstallLocator
             ' only in the Mid after End If.
             If Version = 10 Then
                 If BereitsRegistriert = True Then
-                    Registry1.SetValue("K10", 98521016543521, Microsoft.Win32.RegistryValueKind.String)
+                    Registry1.SetValue("K10", "98521016543521", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k10 = Registry1.GetValue("K10", 0).ToString
@@ -377,7 +377,7 @@ Partial Public Class EepInstallLocator
 
             k1 = Registry2.GetValue("K1", 0).ToString
             If k1 = 0 Then
-                Registry2.SetValue("K1", 5897192658459, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K1", "5897192658459", Microsoft.Win32.RegistryValueKind.String)
                 k1 = Registry2.GetValue("K1", 0).ToString
             End If
 
@@ -387,13 +387,13 @@ Partial Public Class EepInstallLocator
 
             k2 = Registry2.GetValue("K2", 0).ToString
             If k2 = 0 Then
-                Registry2.SetValue("K2", 1789842384725, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K2", "1789842384725", Microsoft.Win32.RegistryValueKind.String)
                 k2 = Registry2.GetValue("K2", 0).ToString
             End If
 
             If Version = 2 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K2", 1789242384725, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K2", "1789242384725", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k2 = Registry2.GetValue("K2", 0).ToString
@@ -416,13 +416,13 @@ Partial Public Class EepInstallLocator
 
             k3 = Registry2.GetValue("K3", 0).ToString
             If k3 = 0 Then
-                Registry2.SetValue("K3", 4546976713458, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K3", "4546976713458", Microsoft.Win32.RegistryValueKind.String)
                 k3 = Registry2.GetValue("K3", 0).ToString
             End If
 
             If Version = 3 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K3", 4546376713458, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K3", "4546376713458", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k3 = Registry2.GetValue("K3", 0).ToString
@@ -445,13 +445,13 @@ Partial Public Class EepInstallLocator
 
             k4 = Registry2.GetValue("K4", 0).ToString
             If k4 = 0 Then
-                Registry2.SetValue("K4", 6451765113574, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K4", "6451765113574", Microsoft.Win32.RegistryValueKind.String)
                 k4 = Registry2.GetValue("K4", 0).ToString
             End If
 
             If Version = 4 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K4", 6451465113574, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K4", "6451465113574", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k4 = Registry2.GetValue("K4", 0).ToString
@@ -474,13 +474,13 @@ Partial Public Class EepInstallLocator
 
             k5 = Registry2.GetValue("K5", 0).ToString
             If k5 = 0 Then
-                Registry2.SetValue("K5", 8412321412452, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K5", "8412321412452", Microsoft.Win32.RegistryValueKind.String)
                 k5 = Registry2.GetValue("K5", 0).ToString
             End If
 
             If Version = 5 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K5", 8412521412452, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K5", "8412521412452", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k5 = Registry2.GetValue("K5", 0).ToString
@@ -503,13 +503,13 @@ Partial Public Class EepInstallLocator
 
             k6 = Registry2.GetValue("K6", 0).ToString
             If k6 = 0 Then
-                Registry2.SetValue("K6", 4512445195135, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K6", "4512445195135", Microsoft.Win32.RegistryValueKind.String)
                 k6 = Registry2.GetValue("K6", 0).ToString
             End If
 
             If Version = 6 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K6", 4512645195135, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K6", "4512645195135", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k6 = Registry2.GetValue("K6", 0).ToString
@@ -532,13 +532,13 @@ Partial Public Class EepInstallLocator
 
             k7 = Registry2.GetValue("K7", 0).ToString
             If k7 = 0 Then
-                Registry2.SetValue("K7", 1942165742313, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K7", "1942165742313", Microsoft.Win32.RegistryValueKind.String)
                 k7 = Registry2.GetValue("K7", 0).ToString
             End If
 
             If Version = 7 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K7", 1942765742313, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K7", "1942765742313", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k7 = Registry2.GetValue("K7", 0).ToString
@@ -561,13 +561,13 @@ Partial Public Class EepInstallLocator
 
             k8 = Registry2.GetValue("K8", 0).ToString
             If k8 = 0 Then
-                Registry2.SetValue("K8", 94522154621090, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K8", "94522154621090", Microsoft.Win32.RegistryValueKind.String)
                 k8 = Registry2.GetValue("K8", 0).ToString
             End If
 
             If Version = 8 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K8", 94528154621090, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K8", "94528154621090", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k8 = Registry2.GetValue("K8", 0).ToString
@@ -590,13 +590,13 @@ Partial Public Class EepInstallLocator
 
             k9 = Registry2.GetValue("K9", 0).ToString
             If k9 = 0 Then
-                Registry2.SetValue("K9", 65842154154534, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K9", "65842154154534", Microsoft.Win32.RegistryValueKind.String)
                 k9 = Registry2.GetValue("K9", 0).ToString
             End If
 
             If Version = 9 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K9", 65849154154534, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K9", "65849154154534", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k9 = Registry2.GetValue("K9", 0).ToString
@@ -619,13 +619,13 @@ Partial Public Class EepInstallLocator
 
             k10 = Registry2.GetValue("K10", 0).ToString
             If k10 = 0 Then
-                Registry2.SetValue("K10", 98520216543521, Microsoft.Win32.RegistryValueKind.String)
+                Registry2.SetValue("K10", "98520216543521", Microsoft.Win32.RegistryValueKind.String)
                 k10 = Registry2.GetValue("K10", 0).ToString
             End If
 
             If Version = 10 Then
                 If BereitsRegistriert = True Then
-                    Registry2.SetValue("K10", 98521016543521, Microsoft.Win32.RegistryValueKind.String)
+                    Registry2.SetValue("K10", "98521016543521", Microsoft.Win32.RegistryValueKind.String)
                 End If
 
                 k10 = Registry2.GetValue("K10", 0).ToString
