@@ -421,20 +421,20 @@ Public Module Ablaeufe
     ''' <summary>
     ''' Exit with changes asks (message 8) and saves on Yes; the program ends inside.
     ''' </summary>
-    Public Sub Beenden_Ja()
+    Private Sub Beenden(Antwort As DialogResult)
         Starten()
         Setzen(0, 1, 2, 2)
         AnlagenNameInklPfad = Datei
-        Bestaetigen(DialogResult.Yes)
+        Bestaetigen(Antwort)
         F.mnu_Beenden.PerformClick()
     End Sub
 
+    Public Sub Beenden_Ja()
+        Beenden(DialogResult.Yes)
+    End Sub
+
     Public Sub Beenden_Nein()
-        Starten()
-        Setzen(0, 1, 2, 2)
-        AnlagenNameInklPfad = Datei
-        Bestaetigen(DialogResult.No)
-        F.mnu_Beenden.PerformClick()
+        Beenden(DialogResult.No)
     End Sub
 
 #End Region

@@ -8,10 +8,7 @@ Public Class MyFuncTests
     Private ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N"))
 
     Private Function Datei(Name As String, ParamArray Zeilen() As String) As String
-        Dim Pfad = Path.Combine(Ordner, Name)
-        Directory.CreateDirectory(Path.GetDirectoryName(Pfad))
-        File.WriteAllLines(Pfad, Zeilen)
-        Return Pfad
+        Return TracksElementTests.Modell(Ordner, Name, Zeilen)
     End Function
 
     Private Function Katalog() As String
@@ -23,22 +20,21 @@ Public Class MyFuncTests
 
     <Fact>
     Public Sub INF_Eintrag_schreiben_lesen_und_loeschen()
-        Dim Datei = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N") & ".inf")
-        File.WriteAllText(Datei, "[Gleise00]" & vbCrLf & "Name_GER=""Kopf""" & vbCrLf & "[Gleise01]" & vbCrLf & "Name_GER=""Erste""" & vbCrLf)
+        Dim INF = Datei("x.inf", "[Gleise00]", "Name_GER=""Kopf""", "[Gleise01]", "Name_GER=""Erste""")
 
         ' The first section without Name_GER is filled; values are stored quoted and read without.
-        Assert.Equal("Gleise02", L.INF_Eintrag_Schreiben(Datei, "x.inf", "Neu", "5"))
-        Assert.Equal("Neu", L.INI_Eintrag_Lesen(Datei, "gleise02", "NAME_GER"))
-        Assert.Equal({"5"}, L.INF_Lesen_Einzelnen_Wert(Datei, 2, "Gleise", "Types", False))
-        Assert.Contains("Name_FRA=""Neu""", File.ReadAllText(Datei))
+        Assert.Equal("Gleise02", L.INF_Eintrag_Schreiben(INF, "x.inf", "Neu", "5"))
+        Assert.Equal("Neu", L.INI_Eintrag_Lesen(INF, "gleise02", "NAME_GER"))
+        Assert.Equal({"5"}, L.INF_Lesen_Einzelnen_Wert(INF, 2, "Gleise", "Types", False))
+        Assert.Contains("Name_FRA=""Neu""", File.ReadAllText(INF))
 
-        L.EintragLoeschen("Gleise02", "Types", Datei)
-        Assert.Equal("", L.INI_Eintrag_Lesen(Datei, "Gleise02", "Types"))
-        Assert.Equal("Neu", L.INI_Eintrag_Lesen(Datei, "Gleise02", "Name_GER"))
+        L.EintragLoeschen("Gleise02", "Types", INF)
+        Assert.Equal("", L.INI_Eintrag_Lesen(INF, "Gleise02", "Types"))
+        Assert.Equal("Neu", L.INI_Eintrag_Lesen(INF, "Gleise02", "Name_GER"))
 
-        L.AbschnittLoeschen("Gleise01", Datei)
-        Assert.DoesNotContain("Erste", File.ReadAllText(Datei))
-        Assert.Equal("Gleise01", L.INF_Eintrag_Schreiben(Datei, "x.inf", "Wieder", ""))
+        L.AbschnittLoeschen("Gleise01", INF)
+        Assert.DoesNotContain("Erste", File.ReadAllText(INF))
+        Assert.Equal("Gleise01", L.INF_Eintrag_Schreiben(INF, "x.inf", "Wieder", ""))
     End Sub
 
     <Fact>

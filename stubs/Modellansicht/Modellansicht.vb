@@ -136,8 +136,8 @@ Public Class Modellansicht
     End Function
 
     ''' <summary>
-    ''' Writes the name of axis _Index into the caller's buffer as the control does: the name,
-    ''' a NUL and the rest of the buffer; past the last axis the buffer starts with a NUL.
+    ''' The caller's buffer Alt after the control wrote Name into it: the name, a NUL and the
+    ''' rest of the buffer; past the last axis the name is empty and the buffer starts with a NUL.
     ''' </summary>
     Private Shared Function Puffer(Name As String, Alt As String) As String
         Dim Neu = Name & vbNullChar
