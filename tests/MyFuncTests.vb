@@ -235,9 +235,10 @@ End Class
 
 ''' <summary>
 ''' EEP_Check and IstEEPgestartet look for EEP among the running processes; a copy of sleep under
-''' EEP's process name stands in for it.
+''' EEP's process name stands in for it. Mono reads a process's name only when asked, so no other test may start
+''' or end processes meanwhile: the collection runs alone, after the others.
 ''' </summary>
-<Collection("EEP")>
+<Collection("Prozesse")>
 Public Class MyFuncProzessTests
 
     Private Function Starten(Name As String) As Process
@@ -275,4 +276,8 @@ Public Class MyFuncProzessTests
         End Try
     End Sub
 
+End Class
+
+<CollectionDefinition("Prozesse", DisableParallelization:=True)>
+Public Class ProzesseSammlung
 End Class

@@ -24,17 +24,18 @@ static char *pfad_wandeln(const char *pfad) {
     struct stat st;
     if (stat(p, &st) == 0) return p;
     char *ergebnis = calloc(strlen(p) + 2, 1);
-    char *rest = p;
+    char *rest = p, *stelle;
     if (*rest == '/') { strcpy(ergebnis, "/"); rest++; }
-    for (char *teil = strtok(rest, "/"); teil; teil = strtok(NULL, "/")) {
+    for (char *teil = strtok_r(rest, "/", &stelle); teil; teil = strtok_r(NULL, "/", &stelle)) {
         size_t laenge = strlen(ergebnis);
         DIR *ordner = opendir(laenge ? ergebnis : ".");
         struct dirent *e;
-        const char *name = teil;
+        char *name = NULL;  /* a copy: the next readdir may reuse the entry */
         while (ordner && (e = readdir(ordner)))
-            if (strcasecmp(e->d_name, teil) == 0) { name = e->d_name; if (!strcmp(name, teil)) break; }
+            if (strcasecmp(e->d_name, teil) == 0) { free(name); name = strdup(e->d_name); if (!strcmp(name, teil)) break; }
         if (laenge && ergebnis[laenge - 1] != '/') strcat(ergebnis, "/");
-        strcat(ergebnis, name);
+        strcat(ergebnis, name ? name : teil);
+        free(name);
         if (ordner) closedir(ordner);
     }
     free(p);
