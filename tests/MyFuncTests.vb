@@ -235,8 +235,8 @@ End Class
 
 ''' <summary>
 ''' EEP_Check and IstEEPgestartet look for EEP among the running processes; a copy of sleep under
-''' EEP's process name stands in for it. Mono reads a process's name only when asked, so no other test may start
-''' or end processes meanwhile: the collection runs alone, after the others.
+''' EEP's process name stands in for it. Mono reads a process's name only when asked, so no other
+''' test may start or end processes meanwhile: the collection runs alone, after the others.
 ''' </summary>
 <Collection("Prozesse")>
 Public Class MyFuncProzessTests
