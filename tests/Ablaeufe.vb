@@ -437,6 +437,37 @@ Public Module Ablaeufe
         Beenden(DialogResult.No)
     End Sub
 
+    ''' <summary>
+    ''' Closing the main window with changes asks the same way.
+    ''' </summary>
+    Public Sub Schliessen_Ja()
+        Starten()
+        Setzen(0, 1, 2, 2)
+        AnlagenNameInklPfad = Datei
+        Bestaetigen()
+        F.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Help hands Stellpult.chm from the program folder to the desktop's opener, here an xdg-open
+    ''' put first on PATH that records its argument.
+    ''' </summary>
+    Public Sub Hilfe()
+        Dim Ordner = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N"))
+        Dim Argument = Path.Combine(Ordner, "Argument")
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Argument & """" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(Ordner, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", Ordner & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Starten()
+        F.mnu_Hilfe.PerformClick()
+        For i = 1 To 50
+            If File.Exists(Argument) AndAlso File.ReadAllText(Argument).EndsWith(vbLf) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal(Path.Combine(Application.StartupPath, "Stellpult.chm") & vbLf, File.ReadAllText(Argument))
+    End Sub
+
 #End Region
 
 End Module

@@ -235,10 +235,9 @@ End Class
 
 ''' <summary>
 ''' EEP_Check and IstEEPgestartet look for EEP among the running processes; a copy of sleep under
-''' EEP's process name stands in for it. Mono reads a process's name only when asked, so no other
-''' test may start or end processes meanwhile: the collection runs alone, after the others.
+''' EEP's process name stands in for it.
 ''' </summary>
-<Collection("Prozesse")>
+<Collection("EEP")>
 Public Class MyFuncProzessTests
 
     Private Function Starten(Name As String) As Process
@@ -255,7 +254,11 @@ Public Class MyFuncProzessTests
     Public Sub EEP_laeuft_nach_Prozessname()
         Oberflaeche.EEP("stop")
         Dim L As New EepInstallLocator
-        Assert.False(L.IstEEPgestartet(11))
+        ' Processes that end while the list is read are skipped, here and in EEP_Check.
+        Dim U = Oberflaeche.Unruhe()
+        For i = 1 To 20
+            Assert.False(L.IstEEPgestartet(11))
+        Next
         Dim P = Starten("EEP11x64")
         Try
             Assert.True(L.IstEEPgestartet(11))
@@ -274,10 +277,7 @@ Public Class MyFuncProzessTests
             Q.Kill()
             Q.WaitForExit()
         End Try
+        U.Kill()
     End Sub
 
-End Class
-
-<CollectionDefinition("Prozesse", DisableParallelization:=True)>
-Public Class ProzesseSammlung
 End Class

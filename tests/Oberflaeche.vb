@@ -39,13 +39,23 @@ Public Module Oberflaeche
     End Sub
 
     ''' <summary>
-    ''' Runs Ablaeufe.(Name) in a child process; gives its exit code and everything it printed.
+    ''' Short-lived processes that come and go (for about two minutes), as on a busy machine.
+    ''' </summary>
+    Public Function Unruhe() As Process
+        Return Prozess("bash", "-c ""for i in $(seq 12000); do sleep 0.01; done""")
+    End Function
+
+    ''' <summary>
+    ''' Runs Ablaeufe.(Name) in a child process while other processes come and go; gives its exit
+    ''' code and everything it printed.
     ''' </summary>
     Public Function Kind(Name As String, Optional RegistryPfad As String = Nothing) As Tuple(Of Integer, String)
+        Dim U = Unruhe()
         Dim P = Prozess("mono", """" & Assembly.GetExecutingAssembly().Location & """ " & Name, RegistryPfad)
         Dim Fehler = P.StandardError.ReadToEndAsync()
         Dim Ausgabe = P.StandardOutput.ReadToEnd()
         If Not P.WaitForExit(120000) Then P.Kill()
+        U.Kill()
         Return Tuple.Create(P.ExitCode, Ausgabe & Fehler.Result)
     End Function
 

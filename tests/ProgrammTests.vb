@@ -22,6 +22,7 @@ Public Class ProgrammTests
     <InlineData("Zuordnung_loeschen")>
     <InlineData("Zuordnung_Regeln")>
     <InlineData("Speichern_und_Oeffnen")>
+    <InlineData("Hilfe")>
     Public Sub Ablauf(Name As String)
         EEP("start")
         Dim Ergebnis = Kind(Name)
@@ -31,13 +32,13 @@ Public Class ProgrammTests
     <Theory>
     <InlineData("Beenden_Ja", True)>
     <InlineData("Beenden_Nein", False)>
+    <InlineData("Schliessen_Ja", True)>
     Public Sub Beenden_fragt_nach_dem_Speichern(Name As String, Gespeichert As Boolean)
         EEP("start")
         Dim Datei = Path.Combine(EEP_Home, "TELLAVEL", "Test.ini")
         If File.Exists(Datei) Then File.Delete(Datei)
-        ' The program ends with End; Mono may then fail in a finalizer, so the exit code is not
-        ' looked at.
         Dim Ergebnis = Kind(Name)
+        Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
         Assert.Contains("DIALOG Frage", Ergebnis.Item2)
         Assert.Equal(Gespeichert, File.Exists(Datei))
         If Gespeichert Then Assert.Contains("[2,2]", File.ReadAllText(Datei))

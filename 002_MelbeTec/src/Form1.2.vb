@@ -23,11 +23,15 @@ Partial Public Class Form1
 
 
         ' Only the first process named VideoWizzard is killed. Any further instances keep running.
+        ' A process that ended after GetProcesses has no name under Mono and is skipped.
         For Each _pr As Process In Process.GetProcesses
-            If _pr.ProcessName = "VideoWizzard" Then
-                _pr.Kill()
-                Exit For
-            End If
+            Try
+                If _pr.ProcessName = "VideoWizzard" Then
+                    _pr.Kill()
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
 
 

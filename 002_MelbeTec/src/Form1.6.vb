@@ -297,11 +297,15 @@ Partial Public Class Form1
         'Zunächst Videowidget beenden, falls es noch läuft
         Dim all As Process() = Process.GetProcesses
         For Each item As Process In all
-            ' Only the first process with this name is killed.
-            If item.ProcessName = "VideoWizzard" Then
-                item.Kill()
-                Exit For
-            End If
+            ' Only the first process with this name is killed. A process that ended after
+            ' GetProcesses has no name under Mono and is skipped.
+            Try
+                If item.ProcessName = "VideoWizzard" Then
+                    item.Kill()
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
         '--Programm-Beenden
 
@@ -315,6 +319,8 @@ Partial Public Class Form1
                 mnu_Speichern_Click(Nothing, Nothing)
             End If
         End If
+        ' Disposed first, so that Mono's finalizers after End find no tool strip to lay out.
+        Me.Dispose()
         End
 
     End Sub

@@ -383,26 +383,28 @@ Partial Public Class EepInstallLocator
         Dim proc As Process()
         Dim Ergebniss As Boolean = False
         proc = Process.GetProcesses
+        ' A process that ended after GetProcesses has no name under Mono and is skipped.
         For Each p As Process In proc
-            If Not System.Environment.Is64BitOperatingSystem = True Then
-                If p.ProcessName.StartsWith("EEP") = True Then
-                    If p.ProcessName.StartsWith("EEP" & Version) = True Then
-                        Ergebniss = True
+            Try
+                If Not System.Environment.Is64BitOperatingSystem = True Then
+                    If p.ProcessName.StartsWith("EEP") = True Then
+                        If p.ProcessName.StartsWith("EEP" & Version) = True Then
+                            Ergebniss = True
+                        End If
                     End If
                 End If
-            End If
-            If System.Environment.Is64BitOperatingSystem = True Then
-                ' On a 64-bit system, only process names containing "x64" count. On a 32-bit
-                ' system, any name starting with "EEP" and the version counts. Process names carry
-                ' no ".exe", so Version 10 matches names starting with "EEP10".
-                If p.ProcessName.StartsWith("EEP") = True And p.ProcessName.Contains("x64") Then
-                    If p.ProcessName.StartsWith("EEP" & Version) = True Then
-                        Ergebniss = True
+                If System.Environment.Is64BitOperatingSystem = True Then
+                    ' On a 64-bit system, only process names containing "x64" count. On a 32-bit
+                    ' system, any name starting with "EEP" and the version counts. Process names carry
+                    ' no ".exe", so Version 10 matches names starting with "EEP10".
+                    If p.ProcessName.StartsWith("EEP") = True And p.ProcessName.Contains("x64") Then
+                        If p.ProcessName.StartsWith("EEP" & Version) = True Then
+                            Ergebniss = True
+                        End If
                     End If
                 End If
-            End If
-
-
+            Catch ex As InvalidOperationException
+            End Try
         Next p
 
         Return Ergebniss

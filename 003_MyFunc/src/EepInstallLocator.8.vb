@@ -255,14 +255,18 @@ Partial Public Class EepInstallLocator
     Diagnostics.Process.GetProcesses
         ' Version 100 is searched as "EEP10".
         If _EEPVersion = 100 Then _EEPVersion = 10
+        ' A process that ended after GetProcesses has no name under Mono and is skipped.
         For Each sEEPs As System.Diagnostics.Process In alleEEPs
-            If UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion _
-        Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "_DEV" _
-        Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "X64" _
-        Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "DEV_X64" Then
-                bEEPgefunden = True
-                Exit For
-            End If
+            Try
+                If UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion _
+            Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "_DEV" _
+            Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "X64" _
+            Or UCase(sEEPs.ProcessName) = "EEP" & _EEPVersion & "DEV_X64" Then
+                    bEEPgefunden = True
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next
         Return bEEPgefunden
     End Function

@@ -35,12 +35,8 @@ EOF
     fi
     ;;
 stop)
-    huelle=$(pgrep -d, -f '"\$0" infinity; true' || true)
     pkill -x EEP11 || true
     while pgrep -x EEP11 >/dev/null; do sleep 0.1; done
-    # Init reaps the wrapping shell a moment later; that is waited for (at most 5 s), as a process
-    # that vanishes while a caller lists processes makes Mono's ProcessName throw.
-    for i in $(seq 50); do ps -p "${huelle:-0}" >/dev/null 2>&1 || break; sleep 0.1; done
     ;;
 *)
     echo "usage: $0 start|stop" >&2
