@@ -31,6 +31,13 @@ Public Module Ablaeufe
     End Sub
 
     ''' <summary>
+    ''' Shift pressed (True) or released on the main window, through its key handlers.
+    ''' </summary>
+    Private Sub Umschalt(Gedrueckt As Boolean)
+        GetType(MelbeTec.Form1).GetMethod(If(Gedrueckt, "Form1_KeyDown", "Form1_KeyUp"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {F, New KeyEventArgs(Keys.ShiftKey)})
+    End Sub
+
+    ''' <summary>
     ''' Chooses icon _IconID on palette tab _Reiter (0 to 3) the way a click on it does.
     ''' </summary>
     Private Sub IconWaehlen(Reiter As Integer, IconID As Integer)
@@ -113,12 +120,16 @@ Public Module Ablaeufe
         Assert.Equal({3, 2}, {AktuellePositionX, AktuellePositionY})
         Assert.Equal(Color.AliceBlue, Kachel(3, 2).BackColor)
         Assert.True(F.IC_Kopieren.Enabled And F.mnu_Einfügen.Enabled)
-        ' Shift marks red and keeps the current tile; the right button opens the tile menu.
-        _ShiftGedrueckt = True
+        ' Shift marks red and keeps the current tile; once it is released a click selects again.
+        Umschalt(True)
         Druecken(Kachel(5, 5))
         Assert.Equal(Color.Red, Kachel(5, 5).BackColor)
         Assert.Equal({3, 2}, {AktuellePositionX, AktuellePositionY})
-        _ShiftGedrueckt = False
+        Umschalt(False)
+        Druecken(Kachel(1, 4))
+        Assert.Equal(Color.AliceBlue, Kachel(1, 4).BackColor)
+        Assert.Equal(Color.Silver, Kachel(5, 5).BackColor)
+        ' The right button opens the tile menu.
         Druecken(Kachel(4, 4), MouseButtons.Right)
         Assert.True(F.ctx_Menue_1.Visible)
         Assert.Equal({4, 4}, {AktuellePositionX, AktuellePositionY})
@@ -218,11 +229,16 @@ Public Module Ablaeufe
         Assert.Equal(0, Kachel(2, 2).Tag.ICON_1)
         Assert.Equal(Color.Silver, Kachel(2, 2).Tag.FarbeHintergrund)
         Assert.False(EtwasKopiert)
-        _ShiftGedrueckt = True
+        ' Marked tiles keep their marks on a right-click, and the tile menu deletes them.
+        Setzen(0, 1, 1, 1)
+        Umschalt(True)
         Druecken(Kachel(6, 3))
+        Druecken(Kachel(1, 1))
+        Umschalt(False)
+        Druecken(Kachel(6, 3), MouseButtons.Right)
         Bestaetigen()
-        F.mnu_Loeschen.PerformClick()
-        Assert.Equal(0, Kachel(6, 3).Tag.ICON_1)
+        F.ctx_Loeschen.PerformClick()
+        Assert.Equal({0, 0}, {Kachel(6, 3).Tag.ICON_1, Kachel(1, 1).Tag.ICON_1})
         Assert.Null(Kachel(6, 3).Tag.IMG_1)
     End Sub
 
@@ -335,6 +351,14 @@ Public Module Ablaeufe
         Assert.Equal({0, 0}, {Kachel(5, 2).Tag.TRACK_A, Kachel(5, 2).Tag.TRACK_B})
         Assert.Equal(Color.LightPink, Kachel(5, 2).Tag.FarbeHintergrund)
         Assert.True(PuzzleVeraendert)
+        ' An end-of-track tile keeps its ID in ID_2 and its icon in field 5.
+        Setzen(3, 1001, 3, 2)
+        Eingeben("21")
+        Zuordnen(4, 5)
+        Assert.Equal(Color.Silver, Kachel(3, 2).Tag.FarbeHintergrund)
+        F.mnu_Zuordnung_loeschen.PerformClick()
+        Assert.Equal(0, Kachel(3, 2).Tag.ID_2)
+        Assert.Equal(Color.LightPink, Kachel(3, 2).Tag.FarbeHintergrund)
     End Sub
 
     Public Sub Zuordnung_Regeln()

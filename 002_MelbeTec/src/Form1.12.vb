@@ -15,7 +15,10 @@ Partial Public Class Form1
         End If
         AktuellePositionX = sender.Tag.Position_X
         AktuellePositionY = sender.Tag.Position_Y
+        ' A right-click keeps the red marks, so the tile menu acts on them like the Bearbeiten menu.
+        Dim Markiert = Panel2.Controls.Cast(Of Control).Where(Function(k) e.Button = MouseButtons.Right And k.BackColor = Color.Red).ToList
         PuzzleAktualisieren(False, False, False)
+        Markiert.ForEach(Sub(k) k.BackColor = Color.Red)
         BereichCopyPastFreigeben(True)
         If e.Button = MouseButtons.Right Then ctx_Menue_1.Show(sender, e.Location)
     End Sub

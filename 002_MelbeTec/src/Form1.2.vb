@@ -51,8 +51,7 @@ Partial Public Class Form1
 
     Private Sub Form1_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.ShiftKey Then
-            If _ShiftGedrueckt Then
-            End If
+            If _ShiftGedrueckt Then _ShiftGedrueckt = False
         End If
 
     End Sub

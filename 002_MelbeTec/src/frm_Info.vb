@@ -39,7 +39,8 @@ Public Class frm_Info
 
     ''' <summary>
     ''' Clears assignment _Nr (1 tracks and switch, 2 to 4 signals) of the current tile and
-    ''' recolours the tile if that field shows an icon.
+    ''' recolours the tile if the field of that assignment shows an icon: the ID_2 of an
+    ''' end-of-track tile belongs to field 5.
     ''' </summary>
     Public Sub Zuordnung_Loeschen(ByVal _Nr As Integer)
         For Each _x As Object In Form1.Panel2.Controls
@@ -57,8 +58,9 @@ Public Class frm_Info
                 Else
                     CallByName(_x.Tag, "ID_" & _Nr, CallType.Set, 0)
                 End If
-                If Controls("E" & _Nr & "_0").BackgroundImage IsNot Nothing Then
-                    _x.Tag.FarbeHintergrund = If(Form1.Komplett_Zugeordnet(_x.Tag, _Nr = 1, _Nr - 1), Color.Silver, Color.LightPink)
+                Dim Feld As Integer = If(_Nr = 2 And _x.Tag.ICON_5 >= 1000, 5, _Nr)
+                If Controls("E" & Feld & "_0").BackgroundImage IsNot Nothing Then
+                    _x.Tag.FarbeHintergrund = If(Form1.Komplett_Zugeordnet(_x.Tag, Feld = 1, Feld - 1), Color.Silver, Color.LightPink)
                 End If
                 PuzzleVeraendert = True
                 Exit For
