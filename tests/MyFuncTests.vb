@@ -217,6 +217,32 @@ Public Class MyFuncTests
     End Sub
 
     <Fact>
+    Public Sub GetAsci_zaehlt_die_Zeichencodes_zusammen()
+        Assert.Equal("65", L.GetAsci("A"))
+        Assert.Equal("769", L.GetAsci("MelbeTec"))
+    End Sub
+
+    ''' <summary>
+    ''' DateiVerschieben upper-cases the whole path, so the call goes relative from Ordner.
+    ''' </summary>
+    <Fact>
+    Public Sub Gepacktes_Modell_verschieben()
+        Datei("RES.UNP/LOK.3DM", "Modell")
+        Datei("RES.UNP/LOK.INI", "[FileInfo]")
+        Directory.CreateDirectory(Path.Combine(Ordner, "RES"))
+        Dim Vorher = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Ordner
+        Try
+            Assert.True(L.DateiVerschieben("RES.UNP/LOK.3DM"))
+        Finally
+            Environment.CurrentDirectory = Vorher
+        End Try
+        Assert.Equal("Modell", File.ReadAllText(Path.Combine(Ordner, "RES", "LOK.3DM")).Trim())
+        Assert.True(File.Exists(Path.Combine(Ordner, "RES", "LOK.INI")))
+        Assert.False(File.Exists(Path.Combine(Ordner, "RES.UNP", "LOK.3DM")))
+    End Sub
+
+    <Fact>
     Public Sub Modell_aus_dem_Betrachter()
         Dim Modell = TracksElementTests.Modell(Ordner, "Lok.3dm", "ModelInfo=7", "Cabin=1", "LOD=0,120,40,30,20,10", "Achse=Tuer,0,100", "Achse=Dach,0,50")
         Dim Daten As Daten_Modell = L.Modell_Auswerten(New Modellansicht.Modellansicht, Modell, 0)

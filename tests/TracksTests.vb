@@ -47,6 +47,14 @@ Public Class TracksTests
         Assert.Equal({10.0F, -5.0F, 20.0F, -5.0F}, {Gleise(1).SX, Gleise(1).SY, Gleise(1).ZX, Gleise(1).ZY})
         Assert.True(Gleise(1).Gerade)
         Assert.Equal(1, Gleise(1).GleisSystemID)
+
+        ' Stored from the far tracks' side, the switch's Abzweig and KoAbzweig are found as well.
+        XE.Element("Gleissystem").Elements("Gleisverbindung").Last().Remove()
+        XE.Element("Gleissystem").Add(<Gleisverbindung GleisID1="4" Anschluss1="Anfang" GleisID2="2" Anschluss2="EndeAbzweig"/>,
+                                      <Gleisverbindung GleisID1="1" Anschluss1="Anfang" GleisID2="2" Anschluss2="EndeKoAbzweig"/>)
+        GLV = Enumerable.Range(0, T.GL_Verbindung_Zaehlen(XE, 0)).Select(Function(i) CType(T.GL_Verbindung_Lesen(XE, 0, i), Daten_Verbindung)).ToList()
+        Dim Weiche As Daten_Gleis = T.GL_Lesen(0, 1, XE, 1, 2, 3, New List(Of Daten_Alle_Modelle), GLV, False)
+        Assert.Equal({1, 3, 4, 1}, {Weiche.Anfang, Weiche.Fahrt, Weiche.Abzweig, Weiche.KoAbzweig})
     End Sub
 
 End Class

@@ -1,5 +1,4 @@
 Imports Builder
-Imports System.Runtime.InteropServices
 Imports Tracks
 Imports MyFunc
 

@@ -1,6 +1,5 @@
 Imports Microsoft.Win32
 Imports System.IO
-Imports System.Runtime.InteropServices
 
 Partial Public Class EepInstallLocator
 
@@ -567,6 +566,7 @@ Partial Public Class EepInstallLocator
                 End If
             End If
         End If
+        Return True
     End Function
     Public Function INF_Lesen(ByVal Suchpfad As String, ByVal Sprache As String) As List(Of String)
         'Benötigt: beide ini-Dateien sowie creator_original.inf

@@ -528,6 +528,7 @@ Partial Public Class EepInstallLocator
         Dim Dim_Ibm As Integer = 0
 
         For I As Integer = 1 To Len(Test)
+            Dim_Ibm += Asc(Mid(Test, I, 1))
         Next
 
         Return Dim_Ibm

@@ -306,9 +306,8 @@ Partial Public Class Tracks
                 _Gleis.KoAbzweig = GL_Eintrag.GleisID2
             Next
 
-            ' Connections stored with this piece on the second side are read only for connectors 0
-            ' and 1. They override the Anfang and Fahrt values set above. Abzweig and KoAbzweig
-            ' come only from connections where this piece is GleisID1.
+            ' Connections stored with this piece on the second side are read for connectors 0 to 3
+            ' as well. They override the Anfang, Fahrt, Abzweig and KoAbzweig values set above.
             Dim vGL5 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 0).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
                                                                                                                           .GleisID1 = t.GleisID1,
                                                                                                                           .GleisAnschluss1 = t.GleisAnschluss1,
@@ -327,6 +326,26 @@ Partial Public Class Tracks
                                                                                                                           .SystemID = t.SystemID})
             For Each GL_Eintrag In vGL6
                 _Gleis.Fahrt = GL_Eintrag.GleisID1
+            Next
+
+            Dim vGL7 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 2).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
+                                                                                                                          .GleisID1 = t.GleisID1,
+                                                                                                                          .GleisAnschluss1 = t.GleisAnschluss1,
+                                                                                                                          .GleisID2 = t.GleisID2,
+                                                                                                                          .GleisAnschluss2 = t.GleisAnschluss2,
+                                                                                                                          .SystemID = t.SystemID})
+            For Each GL_Eintrag In vGL7
+                _Gleis.Abzweig = GL_Eintrag.GleisID1
+            Next
+
+            Dim vGL8 = (From Data In _GLV Where Data.GleisID2 = _Gleis.GleisID And Data.GleisAnschluss2 = 3).Select(Function(t) New Daten_Verbindung() With {.GLVIndex = t.GLVIndex,
+                                                                                                                          .GleisID1 = t.GleisID1,
+                                                                                                                          .GleisAnschluss1 = t.GleisAnschluss1,
+                                                                                                                          .GleisID2 = t.GleisID2,
+                                                                                                                          .GleisAnschluss2 = t.GleisAnschluss2,
+                                                                                                                          .SystemID = t.SystemID})
+            For Each GL_Eintrag In vGL8
+                _Gleis.KoAbzweig = GL_Eintrag.GleisID1
             Next
         End If
 
