@@ -443,14 +443,15 @@ Public Module Ablaeufe
     End Sub
 
     ''' <summary>
-    ''' Exit with changes asks (message 8) and saves on Yes; the program ends inside.
+    ''' Exit with changes asks (message 8) and saves on Yes; the program ends inside. Closing the
+    ''' main window (_Fenster) asks the same way.
     ''' </summary>
-    Private Sub Beenden(Antwort As DialogResult)
+    Private Sub Beenden(Antwort As DialogResult, Optional Fenster As Boolean = False)
         Starten()
         Setzen(0, 1, 2, 2)
         AnlagenNameInklPfad = Datei
         Bestaetigen(Antwort)
-        F.mnu_Beenden.PerformClick()
+        If Fenster Then F.Close() Else F.mnu_Beenden.PerformClick()
     End Sub
 
     Public Sub Beenden_Ja()
@@ -461,15 +462,8 @@ Public Module Ablaeufe
         Beenden(DialogResult.No)
     End Sub
 
-    ''' <summary>
-    ''' Closing the main window with changes asks the same way.
-    ''' </summary>
     Public Sub Schliessen_Ja()
-        Starten()
-        Setzen(0, 1, 2, 2)
-        AnlagenNameInklPfad = Datei
-        Bestaetigen()
-        F.Close()
+        Beenden(DialogResult.Yes, True)
     End Sub
 
     ''' <summary>
@@ -479,9 +473,8 @@ Public Module Ablaeufe
     Public Sub Hilfe()
         Dim Ordner = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N"))
         Dim Argument = Path.Combine(Ordner, "Argument")
-        Directory.CreateDirectory(Ordner)
-        File.WriteAllText(Path.Combine(Ordner, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Argument & """" & vbLf)
-        Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(Ordner, "xdg-open") & """").WaitForExit()
+        Dim Oeffner = TracksElementTests.Modell(Ordner, "xdg-open", "#!/bin/sh", "echo ""$1"" > """ & Argument & """")
+        Diagnostics.Process.Start("chmod", "+x """ & Oeffner & """").WaitForExit()
         Environment.SetEnvironmentVariable("PATH", Ordner & ":" & Environment.GetEnvironmentVariable("PATH"))
         Starten()
         F.mnu_Hilfe.PerformClick()
