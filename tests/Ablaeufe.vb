@@ -80,12 +80,12 @@ Public Module Ablaeufe
     End Sub
 
     ''' <summary>
-    ''' Prints the title of the message the start shows; a start that goes through prints
-    ''' GESTARTET.
+    ''' Starts the program through its own entry point and prints the title of the message the
+    ''' start shows; a start that goes through prints GESTARTET once its window is closed.
     ''' </summary>
     Public Sub Start_Fehler()
         Bestaetigen(DialogResult.OK)
-        Starten()
+        GetType(MelbeTec.Form1).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
         Console.WriteLine("GESTARTET")
     End Sub
 

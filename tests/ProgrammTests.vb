@@ -51,6 +51,8 @@ Public Class ProgrammTests
         Dim Ergebnis = Kind("Start_Fehler", Leer)
         Assert.Contains("DIALOG Hinweis", Ergebnis.Item2)
         Assert.DoesNotContain("GESTARTET", Ergebnis.Item2)
+        Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
+        Assert.DoesNotContain("Unhandled Exception", Ergebnis.Item2)
     End Sub
 
     <Fact>
@@ -60,6 +62,8 @@ Public Class ProgrammTests
         Dim Ergebnis = Kind("Start_Fehler")
         Assert.Contains("DIALOG Fehler", Ergebnis.Item2)
         Assert.DoesNotContain("GESTARTET", Ergebnis.Item2)
+        Assert.True(Ergebnis.Item1 = 0, Ergebnis.Item2)
+        Assert.DoesNotContain("Unhandled Exception", Ergebnis.Item2)
     End Sub
 
 End Class

@@ -134,6 +134,7 @@ Partial Public Class Form1
             Dim Gestartet As Boolean = MF.IstEEPgestartet(EEPVersion)
             If Not Gestartet Then
                 MsgBox(ListeTexte(148), MsgBoxStyle.Critical, ListeTexte(127))
+                Me.Dispose()
                 End
             End If
             ' Disposing a tab page also removes it from TabControl1, so the later tab indices
@@ -243,6 +244,7 @@ Partial Public Class Form1
             Next
         Else
             MsgBox(ListeTexte(15), MsgBoxStyle.Critical, ListeTexte(3))
+            Me.Dispose()
             End
         End If
         ' This line is reached only when Start has more than one field, because the Else branch
@@ -277,6 +279,7 @@ Partial Public Class Form1
         ' An empty layout path ends the program after an information message.
         If Start(5) = "" Then
             MsgBox(ListeTexte(124), MsgBoxStyle.Information, ListeTexte(3))
+            Me.Dispose()
             End
         Else
             ' Invalidate and DoEvents let the window and the message paint before the long load
@@ -289,6 +292,7 @@ Partial Public Class Form1
         End If
         If File.Exists(Start(5)) = False Then
             MsgBox(ListeTexte(126), MsgBoxStyle.Critical, ListeTexte(127))
+            Me.Dispose()
             End
         End If
         xlDatei = XElement.Load(Start(5))
