@@ -33,6 +33,8 @@ EOF
         # The wrapping shell reaps EEP11 when it is stopped, so no zombie named EEP11 remains.
         nohup bash -c '"$0" infinity; true' "$EEP_HOME/EEP11" >/dev/null 2>&1 &
     fi
+    # Returns once EEP11 runs, so that a "stop" right after it finds the process to end.
+    until pgrep -x EEP11 >/dev/null; do sleep 0.1; done
     ;;
 stop)
     pkill -x EEP11 || true
