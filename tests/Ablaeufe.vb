@@ -77,7 +77,20 @@ Public Module Ablaeufe
         Assert.Equal({"Bahnhof", "Stellwerk"}, ListeKamera.Select(Function(k) k.name))
         Assert.Equal(25.0F, ListeKamera3D.Single().SX)
         Assert.NotEmpty(ListeSignaleH)
+
+        ' Each signal walks afresh: the second one's walk ends at an open track end and gets no
+        ' point; the third one's point lies on track 2 of its own system, 2000 below the rails.
+        ListeSignale = New List(Of Daten_Signal) From {Signal(1, 1, 1, 800), Signal(2, 1, 3, 200), Signal(3, 2, 1, 1000)}
+        ListeSignaleH.Clear()
+        F.HSignal(1)
+        F.HSignal(2)
+        Assert.Equal({1, 3}, ListeSignaleH.Select(Function(s) s.Key_ID))
+        Assert.True(ListeSignaleH(1).SY > 10, ListeSignaleH(1).SY.ToString())
     End Sub
+
+    Private Function Signal(Key As Integer, System As Integer, Gleis As Integer, Position As Single) As Daten_Signal
+        Return New Daten_Signal With {.Key_ID = Key, .GleisSystem = System, .GleisID = Gleis, .Position = Position, .ParaOderAnti = 1, .wirkungsdistanz = 1500}
+    End Function
 
     ''' <summary>
     ''' Starts the program through its own entry point and prints the title of the message the
@@ -153,6 +166,9 @@ Public Module Ablaeufe
         Setzen(3, 36, 4, 1)
         Assert.Equal(36, Kachel(4, 1).Tag.ICON_5)
         Assert.NotNull(Kachel(4, 1).BackgroundImage)
+        ' A tab changed by keyboard changes the layer as a click does.
+        Global.MelbeTec.My.MyProject.Forms.frm_Elemente.TabControl1.SelectedIndex = 1
+        Assert.Equal(2, Layer)
     End Sub
 
     Public Sub Spalten_und_Zeilen()
@@ -386,9 +402,42 @@ Public Module Ablaeufe
         Assert.Equal({"-B", "-C", "", ""}, F.SwitchSetZuordnen(40, False, 3, 1, 4, 3, 0))
         Assert.Equal({"", "", "", ""}, F.SwitchSetZuordnen(40, False, 3, 1, 5, 4, 0))
         Assert.Equal({"BC", "BD", "AD", "AC"}, F.SwitchSetZuordnen(24, False, 3, 0, 0, 0, 0))
+        Assert.Equal({"AD", "BD", "BC", "AC"}, F.SwitchSetZuordnen(25, True, 3, 0, 0, 0, 0))
         Verdreht = True
         Assert.Equal({"AD", "BD", "BC", "AC"}, F.SwitchSetZuordnen(24, True, 3, 0, 0, 0, 0))
         Assert.Empty(F.SwitchSetZuordnen(40, False, 99, 1, 3, 4, 0))
+    End Sub
+
+    ''' <summary>
+    ''' The switch preview (frm_Tauschen): the selected piece runs from (5, 0) to (15, 0), the piece
+    ''' after it goes on from its end, first straight down, then as a quarter arc. Each is drawn
+    ''' from the shifted end of the first, which lies at pixel (390, 350).
+    ''' </summary>
+    Public Sub Weiche_zeichnen()
+        Starten()
+        Liste_Gleise.Add(New Daten_Gleis With {.Key_ID = 99, .Fahrt = 91, .Gerade = True, .SX = 5, .ZX = 15})
+        Dim Folge As New Daten_Gleis With {.Anfang = 91, .Gerade = True, .SX = 15, .ZX = 15, .ZY = 10}
+        Liste_Gleise.Add(Folge)
+        Temp_SGID = 99
+        Dim Farben As New List(Of Integer)
+        Antworten(Sub(T)
+                      Dim P = DirectCast(T, frm_Tauschen).Panel1
+                      For Each Punkt In {New Point(390, 370), New Point(418, 362)}
+                          P.Refresh()
+                          Application.DoEvents()
+                          Using Bild As New Bitmap(P.Width, P.Height), G = Graphics.FromImage(Bild)
+                              G.CopyFromScreen(P.PointToScreen(Point.Empty), Point.Empty, Bild.Size)
+                              Farben.Add(Bild.GetPixel(Punkt.X, Punkt.Y).ToArgb())
+                          End Using
+                          ' The arc: a circle of radius 10 around (15, 10), from its top a quarter clockwise.
+                          With Folge
+                              .Gerade = False : .RE_L = 5 : .RE_T = 0 : .RE_W = 20 : .RE_H = 20 : .Startwinkel = 270 : .Endwinkel = 90
+                          End With
+                      Next
+                      T.Close()
+                  End Sub)
+        Global.MelbeTec.My.MyProject.Forms.frm_Tauschen.ShowDialog()
+        Assert.Equal({Color.Red.ToArgb(), Color.Red.ToArgb()}, Farben)
     End Sub
 
 #End Region

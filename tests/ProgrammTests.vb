@@ -21,6 +21,7 @@ Public Class ProgrammTests
     <InlineData("Zuordnung_abbrechen")>
     <InlineData("Zuordnung_loeschen")>
     <InlineData("Zuordnung_Regeln")>
+    <InlineData("Weiche_zeichnen")>
     <InlineData("Speichern_und_Oeffnen")>
     <InlineData("Hilfe")>
     Public Sub Ablauf(Name As String)

@@ -190,6 +190,7 @@ Partial Public Class Form1
                 End If
             Next
 
+            Toolbild.Dispose()
             Toolbild = DirectCast(Image.FromFile(Start(0) & "/Tool/Menuebarc.bmp"), Bitmap)
             Xpos = 0
             For Nr As Integer = 1 To 4
@@ -227,6 +228,7 @@ Partial Public Class Form1
                 End If
             Next
 
+            Toolbild.Dispose()
             Toolbild = DirectCast(Image.FromFile(Start(0) & "/Tool/Toolbar3d_h.bmp"), Bitmap)
             Xpos = 0
             For Nr As Integer = 1 To 1
@@ -242,6 +244,7 @@ Partial Public Class Form1
                     IC_Gleise.ImageScaling = ToolStripItemImageScaling.None
                 End If
             Next
+            Toolbild.Dispose()
         Else
             MsgBox(ListeTexte(15), MsgBoxStyle.Critical, ListeTexte(3))
             Me.Dispose()

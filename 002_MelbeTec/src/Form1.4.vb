@@ -224,6 +224,7 @@ Partial Public Class Form1
                 Else
                     Dim treffer = ""
                     Dim count As Integer = 0
+                    zweitesMal = ""
                     ' Walks from track to track until the remaining distance is used up. Each pass
                     ' handles one track.
                     Do
@@ -287,7 +288,7 @@ Partial Public Class Form1
                             If sg.Key_ID = 7 Then
                                 Dim ee = ""
                             End If
-                            If item.GleisID = dazu2 Then
+                            If item.GleisID = dazu2 And item.GleisSystemID = _SystemID Then
 
                                 If sg.ParaOderAnti = 0 Then
                                     Dim Xm2 = item.PosX - 150 * item.NorX

@@ -139,7 +139,7 @@ Partial Public Class Form1
                 End If
 
 
-                If Verdreht = False Then
+                If _Verdreht = False Then
                     ' Icons 24 and 25 get a fixed list that does not depend on the G values.
                     If _IconID = 24 Then
                         _W(0) = "BC"
@@ -154,7 +154,7 @@ Partial Public Class Form1
                         _W(3) = "AC"
                     End If
                 End If
-                If Verdreht = True Then
+                If _Verdreht = True Then
                     If _IconID = 24 Then
                         _W(0) = "AD"
                         _W(1) = "BD"

@@ -363,6 +363,7 @@ Partial Public Class Form1
                             Catch ex As Exception
 
                             End Try
+                            g.Dispose()
 
                             ' Silver pixels become transparent so the panel's background colour
                             ' shows through the composed image.

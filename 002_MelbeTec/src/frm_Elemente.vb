@@ -271,7 +271,7 @@ Public Class frm_Elemente
     ''' Switching tabs changes the current layer and puts back the bitmap of the red tile on that
     ''' tab. If no tile there is red, IMG stays Nothing.
     ''' </summary>
-    Public Sub TabControl1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.Click
+    Public Sub TabControl1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.Click, TabControl1.SelectedIndexChanged
         Select Case TabControl1.SelectedIndex
             Case 0
                 Layer = 1

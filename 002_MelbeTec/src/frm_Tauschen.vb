@@ -89,8 +89,9 @@ Public Class frm_Tauschen
                 g.TranslateTransform(350, 350)
                 g.ScaleTransform(4, 4)
                 g.SmoothingMode = SmoothingMode.HighSpeed
-                OffsetX1 = SX * -1
-                OffsetY1 = SY * -1
+                ' The following piece is shifted by minus its own start, then drawn from SX, SY.
+                OffsetX1 = gl.SX * -1
+                OffsetY1 = gl.SY * -1
 
                 Dim _pen As Pen = New Pen(Color.Red)
                 Dim MyBrush As New HatchBrush(HatchStyle.OutlinedDiamond, Color.Red, Color.Red)
@@ -99,7 +100,7 @@ Public Class frm_Tauschen
                 If gl.Gerade = True Then
                     g.DrawLine(_pen, SX, SY, gl.ZX + OffsetX1 + SX, gl.ZY + OffsetY1 + SY)
                 Else
-                    Dim TempRect As RectangleF = New RectangleF(gl.RE_L + OffsetX - 35, gl.RE_T + OffsetY, gl.RE_W, gl.RE_H)
+                    Dim TempRect As RectangleF = New RectangleF(gl.RE_L + OffsetX1 + SX, gl.RE_T + OffsetY1 + SY, gl.RE_W, gl.RE_H)
                     g.DrawArc(_pen, TempRect, gl.Startwinkel, gl.Endwinkel)
                     _pen.Dispose()
                 End If
