@@ -167,12 +167,13 @@ Public Class MyFuncTests
             Datei("Res/Signale/S1.3dm")
             Datei("Res/Signale/S1.ini", "[FileInfo]", "Name_GER=""Signal Eins""")
             Datei("Res/Rollmaterial/Lük.3dm")
-            Datei("Res/Rollmaterial/Lük.ini", "[FileInfo]", "Name_GER=""Lük HD""")
+            Datei("Res/Rollmaterial/LÜK.INI", "[FileInfo]", "Name_GER=""Lük HD""")
             L.UmlauteUmbenennen(Ordner, Path.Combine(Ordner, "Res"))
 
             Assert.Equal("Signal Eins", Abfrage(DB, "SELECT sName FROM DB_KAT WHERE sPath = @Pfad", "\Signale\S1.3dm"))
             ' HD(GK3) rows get the repaired path, and sbPfad the INI of the stored one.
             Assert.Equal(UCase("\Rollmaterial\L" & Kaputt & "k.INI"), Abfrage(DB, "SELECT sbPfad FROM DB_KAT WHERE sPath = @Pfad", "\Rollmaterial\Lük.3dm"))
+            Assert.Equal("Lük HD", Abfrage(DB, "SELECT sName FROM DB_KAT WHERE sPath = @Pfad", "\Rollmaterial\Lük.3dm"))
             Assert.Equal("Haus", Abfrage(DB, "SELECT sName FROM DB_KAT WHERE sPath = @Pfad", "\Immobilien\Haus.3dm"))
         End Using
     End Sub
@@ -181,18 +182,20 @@ Public Class MyFuncTests
     Public Sub INF_Eintrag_loeschen_nummeriert_nach()
         Dim INF = Path.Combine(Ordner, "Kat.inf")
         Dim Saetze As New List(Of EepInstallLocator.Datensatz)
-        For Each Nr In {1, 2, 3}
+        For Each Nr In {1, 2, 3, 4}
             Saetze.Add(New EepInstallLocator.Datensatz With {.A_INF_Path = INF, .H_Kompletter_Name = "Kat_00", .H_Name_GER = "Kat", .H_IconID = 3,
-                       .D_Name = "Kat_", .D_ID = Nr, .D_Kompletter_Name = "Kat_0" & Nr, .D_Name_GER = {"Eins", "Zwei", "Drei"}(Nr - 1),
+                       .D_Name = "Kat_", .D_ID = Nr, .D_Kompletter_Name = "Kat_0" & Nr, .D_Name_GER = {"Eins", "Zwei", "Drei", "Vier"}(Nr - 1),
                        .D_FilterSection = "Kat_0" & Nr, .D_ScanPath = {"\P" & Nr}, .D_Types = {"1", "2"}, .D_Icons = New String() {}})
         Next
-        Using DB = Modelle({"DB_KAT", "Drei", "Kat_03"}, {"Models", "Drei", "Kat_03"})
+        Using DB = Modelle({"DB_KAT", "Drei", "Kat_03"}, {"Models", "Drei", "Kat_03"}, {"DB_KAT", "Vier", "Kat_04"}, {"Models", "Vier", "Kat_04"})
             L.INI_Neu_Schreiben(INF, "L", Ordner, "Zwei", Saetze)
 
-            Assert.Equal({"Kat", "Eins", "Drei", "Kat_"}, L.INF_Lesen(INF, "DE"))
+            Assert.Equal({"Kat", "Eins", "Drei", "Vier", "Kat_"}, L.INF_Lesen(INF, "DE"))
             Assert.Equal({"Kat_02", "1,2", "\P3"}, {L.INI_Eintrag_Lesen(INF, "Kat_02", "FilterSection"), L.INI_Eintrag_Lesen(INF, "Kat_02", "Types"), L.INI_Eintrag_Lesen(INF, "Kat_02", "ScanPath1")})
             Assert.Equal("Kat_02", Abfrage(DB, "SELECT sSection FROM DB_KAT WHERE sPath = @Pfad", "Kat_03"))
             Assert.Equal("Kat_02", Abfrage(DB, "SELECT sSection FROM Models WHERE sPath = @Pfad", "Kat_03"))
+            Assert.Equal("Kat_03", Abfrage(DB, "SELECT sSection FROM DB_KAT WHERE sPath = @Pfad", "Kat_04"))
+            Assert.Equal("Kat_03", Abfrage(DB, "SELECT sSection FROM Models WHERE sPath = @Pfad", "Kat_04"))
         End Using
     End Sub
 
@@ -251,6 +254,9 @@ Public Class MyFuncTests
         Assert.True(Daten.isCabin)
         Assert.Equal({3, 40, 30, 20, 10, 20}, {Daten.Lod(0).AnzahlLod, Daten.Lod(0).Lod0, Daten.Lod(0).Lod1, Daten.Lod(0).Lod2, Daten.Lod(0).Lod3, Daten.Lod(0).Lod4})
         Assert.Equal({"Tuer", "Dach"}, Daten.Achsen.Select(Function(a) a.AchsenName))
+        ' A zero level after the second one is no level.
+        Dim Zwei = L.Modell_Auswerten(New Modellansicht.Modellansicht, TracksElementTests.Modell(Ordner, "Wagen.3dm", "LOD=0,100,60,40,0,0"), 0).Lod(0)
+        Assert.Equal({1, 60, 40, 0}, {Zwei.AnzahlLod, Zwei.Lod0, Zwei.Lod1, Zwei.Lod2})
 
         Assert.Equal({"3", "40", "30", "20", "10", "20", "True", "4"}, L.Achsen_Lesen(New Modellansicht.Modellansicht, Modell, "Lod GleisID Kabine", False))
         Dim System = TracksElementTests.Modell(Ordner, "Gleisobjekte/System/Prellbock.3dm", "TrackId=2")

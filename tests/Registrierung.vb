@@ -42,13 +42,19 @@ Public Module Registrierung
         ' 11 takes the folder from the machine and the rest from the first user that has the key.
         EEXP("SOFTWARE\Trend\EEP 11.00\EEXP", "C:\EEP11", "0", 0)
         Assert.Equal("C:\EEP11--##--C:\EEP11\Res--##--0--##--False--##--S--##--A.anl3", L.Starten(11))
+        EEXP("SOFTWARE\Trend\EEP 11.00\EEXP", "C:\EEP11", "0", 11 * 65536 + 4)
+        Assert.Equal("C:\EEP11--##--C:\EEP11\Res--##--4--##--False--##--S--##--A.anl3", L.Starten(11))
         Schreiben(RegistryHive.Users, "S-1-5-21-1\Software\Trend\EEP 11.00\EEXP", "LastAnl", "U.anl3", "CtrlWindow", "1", "Scan", "U", "Version", 11 * 65536 + 3)
         Assert.Equal("C:\EEP11--##--C:\EEP11\Resourcen--##--3--##--True--##--U--##--U.anl3", L.Starten(11))
 
-        ' 12: the native key wins over Wow6432Node.
-        EEXP("SOFTWARE\Wow6432Node\Trend\EEP 12.00\EEXP", "C:\Alt", "0", 0)
-        EEXP("SOFTWARE\Trend\EEP 12.00\EEXP", "C:\EEP12", "0", 0)
-        Assert.StartsWith("C:\EEP12--##--C:\EEP12\Res--##--", L.Starten(12))
+        ' 12: the native key wins over Wow6432Node, the user's over both; each minor version is
+        ' what the value holds beyond 12 * 65536.
+        EEXP("SOFTWARE\Wow6432Node\Trend\EEP 12.00\EEXP", "C:\Alt", "0", 12 * 65536 + 1)
+        Assert.Equal("C:\Alt--##--C:\Alt\Res--##--1--##--False--##--S--##--A.anl3", L.Starten(12))
+        EEXP("SOFTWARE\Trend\EEP 12.00\EEXP", "C:\EEP12", "0", 12 * 65536 + 2)
+        Assert.Equal("C:\EEP12--##--C:\EEP12\Res--##--2--##--False--##--S--##--A.anl3", L.Starten(12))
+        Schreiben(RegistryHive.Users, "S-1-5-21-1\Software\Trend\EEP 12.00\EEXP", "LastAnl", "U.anl3", "CtrlWindow", "1", "Scan", "U", "Version", 12 * 65536 + 3)
+        Assert.Equal("C:\EEP12--##--C:\EEP12\Resourcen--##--3--##--True--##--U--##--U.anl3", L.Starten(12))
     End Sub
 
     Public Sub HomeNos_je_Version()

@@ -379,7 +379,7 @@ Partial Public Class EepInstallLocator
                 TrendMEEPVersion = 0
                 TrendMEEPVersion = (CType(Reg_32Sub.GetValue("Version", 0), UInteger))
                 If TrendMEEPVersion > 0 Then
-                    TrendMTVersion = TrendMEEPVersion - 10 * 65536
+                    TrendMTVersion = TrendMEEPVersion - 11 * 65536
                 Else
                     TrendMTVersion = 0
                 End If
@@ -457,7 +457,7 @@ Partial Public Class EepInstallLocator
                 TrendMEEPVersion = 0
                 TrendMEEPVersion = (CType(Reg_32Sub.GetValue("Version", 0), UInteger))
                 If TrendMEEPVersion > 0 Then
-                    TrendMTVersion = TrendMEEPVersion - 10 * 65536
+                    TrendMTVersion = TrendMEEPVersion - 12 * 65536
                 Else
                     TrendMTVersion = 0
                 End If
@@ -481,7 +481,7 @@ Partial Public Class EepInstallLocator
                 TrendMEEPVersion = 0
                 TrendMEEPVersion = (CType(Reg_32Sub.GetValue("Version", 0), UInteger))
                 If TrendMEEPVersion > 0 Then
-                    TrendMTVersion = TrendMEEPVersion - 10 * 65536
+                    TrendMTVersion = TrendMEEPVersion - 12 * 65536
                 Else
                     TrendMTVersion = 0
                 End If
@@ -520,7 +520,7 @@ Partial Public Class EepInstallLocator
                 TrendMEEPVersion = 0
                 TrendMEEPVersion = (CType(Reg_64Sub.GetValue("Version", 0), UInteger))
                 If TrendMEEPVersion > 0 Then
-                    TrendMTVersion = TrendMEEPVersion - 11 * 65536
+                    TrendMTVersion = TrendMEEPVersion - 12 * 65536
                 Else
                     TrendMTVersion = 0
                 End If

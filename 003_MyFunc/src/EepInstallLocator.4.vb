@@ -432,6 +432,7 @@ Partial Public Class EepInstallLocator
                 Exit For
             End If
         Next
+        If KeyNeu <> FilterSection Then Exit Sub
         ' Liste must hold "LEER" after the last path, or at least 100 items. Item n is written as
         ' ScanPath(n+1). ScanPath keys above the last one written are left as they were.
         For Schleife As Integer = 0 To 99

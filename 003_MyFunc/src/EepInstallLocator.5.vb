@@ -237,22 +237,21 @@ Partial Public Class EepInstallLocator
                     ' give "R\Y\a.3dm" and "R.unp\Y\a.3dm".
                     If System.IO.File.Exists(ResourcenPfad & ".unp" & Temp(1)) = True Then DateiPfad = IniModellLesen(ResourcenPfad & ".unp" & Temp(1))
 
-                    ' LIKE treats "_" and "%" in the stored path as wildcards and ignores
-                    ' ASCII case, so rows other than the one being repaired can match.
-                    SQL_Command.CommandText = "UPDATE DB_KAT SET sbPfad = @Neu WHERE sPath LIKE @Alt"
+                    ' Paths are compared exactly: "_" and "%" are common in them.
+                    SQL_Command.CommandText = "UPDATE DB_KAT SET sbPfad = @Neu WHERE sPath = @Alt"
                     SQL_Command.Parameters.Clear()
                     SQL_Command.Parameters.AddWithValue("@Neu", Dateiname)
                     SQL_Command.Parameters.AddWithValue("@Alt", Original)
                     SQL_Command.ExecuteNonQuery()
 
-                    SQL_Command.CommandText = "UPDATE DB_KAT SET sPath = @Neu WHERE sPath LIKE @Alt"
+                    SQL_Command.CommandText = "UPDATE DB_KAT SET sPath = @Neu WHERE sPath = @Alt"
                     SQL_Command.Parameters.Clear()
                     SQL_Command.Parameters.AddWithValue("@Neu", Temp(1))
                     SQL_Command.Parameters.AddWithValue("@Alt", Original)
                     SQL_Command.ExecuteNonQuery()
 
-                    ' This restores the uncorrected path, so the lookup below and its WHERE
-                    ' use the original sPath. A name found under the corrected path above is
+                    ' This restores the uncorrected path for the lookup below; its WHERE uses the
+                    ' corrected sPath stored above. A name found under the corrected path above is
                     ' kept when no file exists under the original path.
                     Temp(1) = Original
                 End If
@@ -264,10 +263,10 @@ Partial Public Class EepInstallLocator
                 ' A string compared with Nothing counts as empty here, so an empty name read
                 ' from the INI also skips the update, not only a missing file.
                 If DateiPfad <> Nothing Then
-                    SQL_Command.CommandText = "UPDATE DB_KAT SET sName = @Neu WHERE sPath LIKE @Alt"
+                    SQL_Command.CommandText = "UPDATE DB_KAT SET sName = @Neu WHERE sPath = @Alt"
                     SQL_Command.Parameters.Clear()
                     SQL_Command.Parameters.AddWithValue("@Neu", DateiPfad)
-                    SQL_Command.Parameters.AddWithValue("@Alt", Temp(1))
+                    SQL_Command.Parameters.AddWithValue("@Alt", If(Temp(0).Contains("_HD(GK3)"), Replace(Temp(1), "�", "ü"), Temp(1)))
                     SQL_Command.ExecuteNonQuery()
                 End If
             End If

@@ -52,6 +52,8 @@ Partial Public Class EepInstallLocator
 
             ' Positions are collected after the removal, so they index the shortened list.
             Dim Liste_ID As New List(Of Integer)
+            ' Old and new FilterSection of every renumbered entry, for the database below.
+            Dim Umbenannt As New List(Of String())
 
             For Each Eintrag In Datensaetze
                 If Eintrag.A_INF_Path = INIDatei Then
@@ -80,6 +82,7 @@ Partial Public Class EepInstallLocator
                 Datensatz_NEU.D_FilterSection = Datensatz_NEU.D_Name & Name_NEU2
 
                 FilterSection_NEW = Datensatz_NEU.D_FilterSection
+                Umbenannt.Add({FilterSection_OLD, FilterSection_NEW})
 
 
                 Datensaetze(ID) = Datensatz_NEU
@@ -169,27 +172,31 @@ Partial Public Class EepInstallLocator
             Next
 
 
-            Dim mySQLConnection As New SQLiteConnection
-            Dim mySQLcmd As New SQLiteCommand
+            Using mySQLConnection As New SQLiteConnection
+                Dim mySQLcmd As New SQLiteCommand
 
-            mySQLConnection.ConnectionString = "Data Source=" & EEP_Kategorie_Pfad & "/Models.db;useutf16encoding = True"
-            mySQLConnection.Open()
+                mySQLConnection.ConnectionString = "Data Source=" & EEP_Kategorie_Pfad & "/Models.db;useutf16encoding = True"
+                mySQLConnection.Open()
 
-            mySQLcmd = mySQLConnection.CreateCommand()
+                ' Each renumbered entry in turn; names are compared exactly, as "_" is common in them.
+                For Each Paar In Umbenannt
+                    FilterSection_OLD = Paar(0)
+                    FilterSection_NEW = Paar(1)
+                    mySQLcmd = mySQLConnection.CreateCommand()
 
-            ' Both parameters hold the names of the last renumbered entry only. LIKE treats % and
-            ' _ in a name as wildcards.
-            mySQLcmd.CommandText = "UPDATE DB_KAT SET sSection = @SectionNeu WHERE sPath LIKE @SectionAlt;"
-            mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
-            mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
-            mySQLcmd.ExecuteNonQuery()
+                    mySQLcmd.CommandText = "UPDATE DB_KAT SET sSection = @SectionNeu WHERE sPath = @SectionAlt;"
+                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
+                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
+                    mySQLcmd.ExecuteNonQuery()
 
-            mySQLcmd = mySQLConnection.CreateCommand()
+                    mySQLcmd = mySQLConnection.CreateCommand()
 
-            mySQLcmd.CommandText = "UPDATE Models SET sSection = @SectionNeu WHERE sPath LIKE @SectionAlt;"
-            mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
-            mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
-            mySQLcmd.ExecuteNonQuery()
+                    mySQLcmd.CommandText = "UPDATE Models SET sSection = @SectionNeu WHERE sPath = @SectionAlt;"
+                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
+                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
+                    mySQLcmd.ExecuteNonQuery()
+                Next
+            End Using
 
         End If
 

@@ -140,7 +140,7 @@ Partial Public Class EepInstallLocator
             LODI = 0
             LODO = 0
         End If
-        If LODE <> LODI Then
+        If LODE <> LODI And LODI <> 0 Then
             LODSumme += 1
         Else
             LODI = 0
