@@ -291,13 +291,12 @@ As Integer
         Dim zahl As String = ""
 
         For i = 0 To 1000
-            ' This reset has no effect, because the Format calls below overwrite zahl for every i
-            ' below 1000.
+            ' This reset has no effect, because the Format calls below overwrite zahl for every i.
             If i = 99 Then
                 zahl = ""
             End If
 
-            If i < 1000 Then
+            If i <= 1000 Then
                 zahl = Format(i, "000")
             End If
             If i < 100 Then
