@@ -84,10 +84,21 @@ Public Class TracksElementTests
         Assert.Equal("0", T.GL_System_Nr_holen(XE, 1, "11"))
         Assert.True(T.GL_Loeschen(XE, 0, 1))
         Assert.Equal(1, T.GL_Zaehlen(XE, 0))
+        ' An appended piece can be updated; its contact target is stored.
+        Dim Neu As New Daten_Gleis With {.GleisSystemID = 1, .GleisID = 9, .clsid = "G", .data = "0", .gsbname = "x"}
+        Assert.Equal(3, T.GL_Schreiben(XE, Neu, 3))
+        Assert.Equal(1, Neu.GleisSystemID)
+        Neu.BereitsGespeichert = True : Neu.Index = 1 : Neu.KontaktZiel = 7
+        Assert.Equal(1, T.GL_Schreiben(XE, Neu, 1))
+        Assert.Equal("7", XE.<Gleissystem>.<Gleis>(1).<KontaktZiel>.Value)
     End Sub
 
     <Fact>
     Public Sub Signale_und_ihre_Lage()
+        XE.<Gleissystem>.<Gleis>(0).<Meldung>(0).Add(<Route Target="2" Start="10" Stop="20" Color="1">
+                                                         <%= From Tabelle In {"Tracks", "TracksDir", "OpenSignal", "OpenSignalStat", "CloseSignal", "CloseSignalStat"}
+                                                             Select New XElement(Tabelle, <Table Count="1" e0="1"/>) %>
+                                                     </Route>)
         Dim S1 As Daten_Signal = T.SG_Lesen(XE, 0, 0, 0, 0, 0, 0)
         Dim S2 As Daten_Signal = T.SG_Lesen(XE, 0, 1, 0, 0, 0, 0)
         Assert.Equal({7, 1, 0, 0}, {S1.Key_ID, S1.GleisSystem, S1.GLIndex, S1.SGIndex})
@@ -101,13 +112,23 @@ Public Class TracksElementTests
         Assert.Equal(-3.003, S2.SY, 3)
 
         S1.stellung = 2
+        S1.Route(0).Target = 5
+        S1.Route(0).Tracks.Add(2)
         Assert.True(T.SG_Schreiben(XE, S1, 1) >= 0)
-        Assert.Equal(2, CType(T.SG_Lesen(XE, 0, 0, 0, 0, 0, 0), Daten_Signal).stellung)
+        Assert.Single(S1.Route)
+        Dim Gelesen As Daten_Signal = T.SG_Lesen(XE, 0, 0, 0, 0, 0, 0)
+        Assert.Equal({2, 5}, {Gelesen.stellung, Gelesen.Route.Single().Target})
+        Assert.Equal({1, 2}, Gelesen.Route.Single().Tracks)
         Dim Neu As New Daten_Signal With {.GleisSystem = 1, .GLIndex = 1, .SGIndex = 1, .Position = 20, .ParaOderAnti = 0,
                                            .clsid = "S", .name = "\Signale\Vorsignal.3dm", .Key_ID = 9, .stellung = 1, .wirkungsdistanz = 50}
         Assert.Equal(3, T.SG_Schreiben(XE, Neu, 3))
         Assert.Equal(2, T.SG_Zaehlen(XE, 0, 1))
         Assert.Equal({9, 1}, {CType(T.SG_Lesen(XE, 0, 1, 1, 0, 0, 0), Daten_Signal).Key_ID, CType(T.SG_Lesen(XE, 0, 1, 1, 0, 0, 0), Daten_Signal).stellung})
+        ' Inserted beside an existing signal, the new one still gets its own Signal element.
+        Neu.GleisSystem = 1 : Neu.GLIndex = 0 : Neu.SGIndex = 0 : Neu.Key_ID = 10 : Neu.stellung = 3
+        Assert.Equal(3, T.SG_Schreiben(XE, Neu, 3))
+        Assert.Equal({7, 2}, {CType(T.SG_Lesen(XE, 0, 0, 0, 0, 0, 0), Daten_Signal).Key_ID, CType(T.SG_Lesen(XE, 0, 0, 0, 0, 0, 0), Daten_Signal).stellung})
+        Assert.Equal({10, 3}, {CType(T.SG_Lesen(XE, 0, 0, 1, 0, 0, 0), Daten_Signal).Key_ID, CType(T.SG_Lesen(XE, 0, 0, 1, 0, 0, 0), Daten_Signal).stellung})
     End Sub
 
     <Fact>
@@ -129,6 +150,7 @@ Public Class TracksElementTests
         K.Sound = T.Sound_Setzen("Glocke", Klaenge)
         Assert.Equal(2, CInt(K.Sound))
         Assert.Equal(1, T.Sound_Setzen("Pfiff", Klaenge))
+        Assert.Equal(1, T.Sound_Setzen("Pfiff", New List(Of Daten_Routen_Sound)))
         Assert.Equal("GLOCKE", T.Sound_Holen(K, Klaenge))
     End Sub
 
@@ -144,6 +166,7 @@ Public Class TracksElementTests
         K3.name = "Rundblick"
         T._3D_Kamera_Schreiben(XE, Liste, 0)
         Assert.Equal("Rundblick", CType(T._3D_Kamera_Lesen(XE, 0, 0, 0, 0, Gleise()), Daten_3DKamera).name)
+        Assert.Equal({"1", "2"}, {XE.<Kamera3D>.<Kammera>.<Gleisort>.@gleisID, XE.<Kamera3D>.<Kammera>.<Gleisort2>.@gleisID})
         T._3D_Kamera_Neu(XE, Liste, 0)
         Assert.Equal(2, T._3D_Kamera_Zaehlen(XE))
         Assert.Equal(1, CType(T._3D_Kamera_Lesen(XE, 1, 0, 0, 0, Gleise()), Daten_3DKamera).Gleisort_gleisID)
@@ -208,6 +231,10 @@ Public Class TracksElementTests
         Dim Lua = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N") & ".lua")
         File.WriteAllText(Lua, "-- Demo" & vbLf & "function EEPMain()" & vbLf & "  if x then" & vbLf & "  end" & vbLf & "  return 1" & vbLf & "end" & vbLf)
         Assert.Equal(5, CType(T._LUA_Lesen(Lua), Daten_LUA).Funktionen.Count)
+        File.WriteAllText(Lua, "functions = {}" & vbLf)
+        Assert.Single(CType(T._LUA_Lesen(Lua), Daten_LUA).Funktionen)
+        File.WriteAllText(Lua, "")
+        Assert.Empty(CType(T._LUA_Lesen(Lua), Daten_LUA).Funktionen)
     End Sub
 
     <Fact>
@@ -216,15 +243,18 @@ Public Class TracksElementTests
         Dim Routen = Enumerable.Range(0, T.RT_Zaehlen(XE)).Select(Function(i) CType(T.RT_Lesen(XE, i), Daten_Routen_Sound)).ToList()
         Assert.Equal("Gueter", T.RTNameSuchen(Routen, 2))
         Assert.Equal("Alle", T.RTNameSuchen(Routen, 99))
-        ' Only the entry not yet stored is appended; the count covers the whole list.
+        ' Only the entry not yet stored is appended; the count covers the stored entries.
         Routen.Add(New Daten_Routen_Sound With {.ID = 3, .Name = "Personen"})
+        Routen.Add(New Daten_Routen_Sound With {.ID = 4, .Name = "Weg", .zuLoeschen = True})
         Assert.Equal(3, T.RT_Schreiben(XE, Routen, 3))
         Assert.Equal(3, T.RT_Zaehlen(XE))
         Assert.Equal({"Alle", "Gueter", "Personen"}, Enumerable.Range(0, 3).Select(Function(i) CType(T.RT_Lesen(XE, i), Daten_Routen_Sound).Name))
         Dim Klaenge = New List(Of Daten_Routen_Sound) From {T.SND_Lesen(XE, 0)}
         T.Sound_Setzen("Glocke", Klaenge)
+        Klaenge.Add(New Daten_Routen_Sound With {.ID = 9, .Name = "Weg", .zuLoeschen = True})
         Assert.Equal(3, T.SND_Schreiben(XE, Klaenge, 3))
         Assert.Equal("Glocke", CType(T.SND_Lesen(XE, 1), Daten_Routen_Sound).Name)
+        Assert.Equal(2, T.SND_Zaehlen(XE))
 
         Assert.Equal(1, T.TimeTable_Zaehlen(XE))
         Dim F As Daten_TimeTable = T.TimeTable_Lesen(XE, 0)
@@ -241,6 +271,165 @@ Public Class TracksElementTests
         Assert.Equal({&H1234, 3}, T.BitAuswerten(T.BitSetzen(&H1234, 3)))
         Assert.Equal(5, T.Nr_Pruefen(New List(Of Integer) From {1, 2}, 5))
         Assert.Equal(3, T.Nr_Pruefen(New List(Of Integer) From {1, 2}, 2))
+    End Sub
+
+    ''' <summary>
+    ''' Points at parameter 0 and along the arc: track 1 is straight from (10, -5), track 2 curves
+    ''' from (20, -5) with radius 100 (drawing units are file units / 100, Y negated).
+    ''' </summary>
+    <Fact>
+    Public Sub Lage_am_Gleisanfang_und_im_Bogen()
+        Dim G = Gleise()
+        ' Train, contact and animated element at parameter 0 stand at the start of the piece.
+        XE.<Fuhrpark>.<Zugverband>.<Gleisort>.@parameter = "0"
+        Dim Zug As Daten_ZV = T.ZV_Lesen(XE, 0, Nothing, "", False, "", False, 0, 0, 0, G, True)
+        Assert.Equal({10.0F, -5.0F}, {Zug.SX, Zug.SY})
+        XE.<Fuhrpark>.<Zugverband>.<Gleisort>.@gleisID = "2"
+        Zug = T.ZV_Lesen(XE, 0, Nothing, "", False, "", False, 0, 0, 0, G, True)
+        Assert.Equal({20.0F, -5.0F}, {Zug.SX, Zug.SY})
+        XE.<Gleissystem>.<Gleis>.<Kontakt>.@Position = "0"
+        Dim K As Daten_KP = T.KP_Lesen(XE, 0, 0, 0, 1, 1000, 0, 0, 0, 4)
+        Assert.Equal({10.0F, 8.0F, 12.0F, -5.0F}, {K.SX, K.SX1, K.SX2, K.SY})
+        Assert.Equal(10.0F, T.PositionKPBerechnen(K, G).SX)
+        K.GleisID = 2
+        Assert.Equal({20.0F, -5.0F}, {T.PositionKPBerechnen(K, G).SX, K.SY})
+        XE.<AnimRoll>.<AnimElement>.<Gleisort>.@parameter = "0"
+        Assert.Equal(10.0F, CType(T.AnimRoll_Lesen(XE, 0, 0, 0, 0, G), Daten_AnimRoll).SX)
+
+        ' An animated element's ends lie 100 before and after it on the same circle.
+        XE.<AnimRoll>.<AnimElement>.<Gleisort>.@gleisID = "2"
+        XE.<AnimRoll>.<AnimElement>.<Gleisort>.@parameter = "100"
+        Dim A As Daten_AnimRoll = T.AnimRoll_Lesen(XE, 0, 0, 0, 0, G)
+        Assert.Equal({20.0, -5.0, 20.909, -6.416}, {Math.Round(A.SX1, 3), Math.Round(A.SY1, 3), Math.Round(A.SX2, 3), Math.Round(A.SY2, 3)})
+
+        ' A route's first track, curved, starts at the route's start distance in either direction.
+        Dim Route As New Daten_SG_Routen With {.Start = 0, .StopS = 100}
+        Route.Tracks.Add(2)
+        Route.TracksDir.Add(1)
+        Dim Signal As New Daten_Signal
+        Signal.Route.Add(Route)
+        T.GL_FS_Berechnen(G, New List(Of Daten_Signal) From {Signal}, 0)
+        Assert.Equal({20.0F, -5.0F}, {G(1).SX1, G(1).SY1})
+        Route.Start = 50
+        Route.TracksDir(0) = 0
+        T.GL_FS_Berechnen(G, New List(Of Daten_Signal) From {Signal}, 0)
+        Assert.Equal({20.479, -5.122}, {Math.Round(G(1).SX1, 3), Math.Round(G(1).SY1, 3)})
+
+        ' A type &H8000 contact gets a point on each side: on a curve, one on the circle 200 inside
+        ' the track, one 200 outside. Track 2 turned to run along +Y has its centre at (19, -5).
+        Dim Zweites = XE.<Gleissystem>.<Gleis>(1)
+        Zweites.<Dreibein>.<Vektor>(1).@x = "0" : Zweites.<Dreibein>.<Vektor>(1).@y = "1"
+        Zweites.<Dreibein>.<Vektor>(2).@x = "-1" : Zweites.<Dreibein>.<Vektor>(2).@y = "0"
+        Zweites.Add(New XElement(XE.<Gleissystem>.<Gleis>.<Kontakt>(0)))
+        Zweites.<Kontakt>.@Position = "60"
+        Zweites.<Kontakt>.@SetType = CStr(&H8000)
+        Dim Beidseits As Daten_KP = T.KP_Lesen(XE, 0, 1, 0, 2, 157, 0, 0, 0, 5)
+        Dim Abstand = Function(X As Single, Y As Single) Math.Round(Math.Sqrt((X - 19) ^ 2 + (Y + 5) ^ 2), 3)
+        Assert.Equal({1.0, 3.0}, {Abstand(Beidseits.SX1, Beidseits.SY1), Abstand(Beidseits.SX2, Beidseits.SY2)})
+    End Sub
+
+    ''' <summary>
+    ''' Under a culture with a decimal comma the file's "." is still read and written as the
+    ''' decimal point, and free text keeps its commas.
+    ''' </summary>
+    <Fact>
+    Public Sub Dezimalwerte_unter_deutscher_Kultur()
+        Dim Vorher = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            XE.<Fuhrpark>.<Zugverband>.@Geschwindigkeit = "40.5"
+            XE.<Fuhrpark>.<Zugverband>.<Rollmaterial>.@bremsung = "0.5"
+            Dim Zug As Daten_ZV = T.ZV_Lesen(XE, 0, Nothing, "", False, "", False, 0, 0, 0, Gleise(), True)
+            Assert.Equal({40.5F, 0.5F}, {Zug.Geschwindigkeit, Zug.Rollmaterial.Single().bremsung})
+            XE.<Gebaeudesammlung>.<Immobile>.@TipBGCR = "0.5"
+            XE.<Gebaeudesammlung>.<Immobile>.@Swim = "1.5"
+            Dim Haus As Daten_GO_Immobilie = T.GO_Einlesen(XE, 0, 0, 0, 0, 0, "", False)
+            Assert.Equal({0.5F, 1.5F}, {Haus.TipBGCR, Haus.Swim})
+            XE.<AnimRoll>.<AnimElement>.<Gleisort>.@parameter = "400.5"
+            Assert.Equal(14.0F, CType(T.AnimRoll_Lesen(XE, 0, 0, 0, 0, Gleise()), Daten_AnimRoll).SX)
+
+            Dim K As Daten_KP = T.KP_Lesen(XE, 0, 0, 0, 1, 1000, 0, 0, 0, 4)
+            K.KontaktDist = "1,5"
+            Assert.Equal(1, T.KP_Schreiben(XE, K, 3))
+            Dim Neu = XE.<Gleissystem>.<Gleis>.<Kontakt>(1)
+            Assert.Equal({"500.5", "1.5"}, {Neu.@Position, Neu.@KontaktDist})
+            Dim Weiche = Gleise()(1)
+            Weiche.TipTxt = "Weiche 3, links"
+            Assert.Equal(1, T.GL_Schreiben(XE, Weiche, 1))
+            Assert.Equal("Weiche 3, links", XE.<Gleissystem>.<Gleis>(1).@TipTxt)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Vorher
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A viewer stand-in whose texture call fails once, as a control that is still loading may.
+    ''' </summary>
+    Private Class Stockend
+        Inherits Modellansicht.Modellansicht
+        Private Versucht As Boolean
+        Public Shadows Function GetUserTextureInfo(ByRef T1 As Boolean, ByRef T2 As Boolean, ByRef T3 As Boolean) As Boolean
+            If Not Versucht Then
+                Versucht = True
+                Throw New InvalidOperationException()
+            End If
+            Return MyBase.GetUserTextureInfo(T1, T2, T3)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub Modell_abfragen_wiederholt_begrenzt()
+        Dim Res = Path.Combine(Path.GetTempPath(), "mt_" & Guid.NewGuid().ToString("N"))
+        ' A pass that fails after the LOD was read starts again with an empty model.
+        Dim Daten As Daten_Modell_RM = T.Modell_Auswerten(New Stockend, Modell(Res, "Signale/Lok.3dm", "TrackId=1", "LOD=0,1000,400,300,200,50").Replace("/", "\"), 500, True)
+        Assert.Single(Daten.Lod)
+        ' A model that never reports its track ID is given up once WarteZeit has passed.
+        Dim Laden = Threading.Tasks.Task.Run(Function() T.Modell_Auswerten(New Modellansicht.Modellansicht, Modell(Res, "Leer.3dm", "TrackId=-1"), 500, True))
+        Assert.True(Laden.Wait(10000))
+        Assert.Equal(-1, CType(Laden.Result, Daten_Modell_RM).TrackID)
+    End Sub
+
+    Private Shared Function Stueck(ID As Integer, X As Single, Y As Single, Kruemmung As Single, Anfang As Integer, Fahrt As Integer) As Daten_Gleis
+        Return New Daten_Gleis With {.GleisID = ID, .GleisSystemID = 1, .PosX = X, .PosY = Y, .DirX = 1, .NorY = 1, .Kruemmung = Kruemmung, .Laenge = 1000, .Anfang = Anfang, .Fahrt = Fahrt}
+    End Function
+
+    Private Shared Function Sg(Gleis As Integer, Richtung As Integer, Position As Single, Distanz As Single) As Daten_Signal
+        Return New Daten_Signal With {.GleisID = Gleis, .GleisSystem = 1, .ParaOderAnti = Richtung, .Position = Position, .wirkungsdistanz = Distanz, .StopAt = 10, .Hofs = 400}
+    End Function
+
+    ''' <summary>
+    ''' Pole, stop and sighting points: each signal on its own track, each one computed afresh.
+    ''' </summary>
+    <Fact>
+    Public Sub Signalpunkte_je_Signal()
+        Dim G = Gleise()
+        Dim Mast = Sg(1, 0, 300, 200)
+        T.Signal_Berechnen_FS_Signal(New List(Of Daten_Signal) From {Mast}, G, False)
+        Assert.Equal({13.0, -5.01}, {Math.Round(Mast.SX1, 3), Math.Round(Mast.SY1, 3)})
+
+        ' Stop points: the first signal's walk ends, the second one's reaches the cap and gets none,
+        ' the third one's track is not among the selected tracks, so it is placed on its own.
+        Dim Erstes = Sg(1, 1, 900, 500), Zweites = Sg(1, 0, 100, 5000), Drittes = Sg(2, 0, 60, 200)
+        G(1).Markiert = True
+        T.Signal_Berechnen_H_Abstand(New List(Of Daten_Signal) From {Erstes, Zweites, Drittes}, G, False)
+        Assert.NotEqual(0.0F, Erstes.SX3)
+        Assert.Equal({0.0F, 0.0F}, {Zweites.SX3, Zweites.SX4})
+        Assert.NotEqual(0.0F, Drittes.SX3)
+
+        ' On a following curved track entered at its start, the stop marker runs from the line 1
+        ' beside the track to the one Hofs / 2 beside it.
+        Dim Bogen = {Stueck(2, 1000, 0, 0.001, 1, 5), Stueck(1, 0, 0, 0, 5, 0)}.ToList()
+        Dim Halt = Sg(1, 0, 100, 300)
+        T.Signal_Berechnen_H_Abstand(New List(Of Daten_Signal) From {Halt}, Bogen, False)
+        Assert.Equal(1.99, Math.Sqrt((Halt.SX3 - Halt.SX4) ^ 2 + (Halt.SY3 - Halt.SY4) ^ 2), 2)
+
+        ' Sighting markers on a following track entered at its start lie 280 apart along it; a
+        ' signal whose walk reaches the cap gets none.
+        Dim Folge = {Stueck(1, 0, 0, 0, 2, 0), Stueck(2, 0, 2000, 0, 1, 0)}.ToList()
+        Dim Sicht = Sg(1, 0, 100, 300), Ohne = Sg(2, 1, 500, 5000)
+        T.Signal_Berechnen_H_Signal(New List(Of Daten_Signal) From {Sicht, Ohne}, Folge, False)
+        Assert.Equal({2.0, 4.8}, {Math.Round(Sicht.SX1, 3), Math.Round(Sicht.SX2, 3)})
+        Assert.Equal({0.0F, 0.0F}, {Ohne.SX1, Ohne.SX2})
     End Sub
 
     ''' <summary>
@@ -267,6 +456,8 @@ Public Class TracksElementTests
         Dim Daten As Daten_Modell_RM = Lok.ModellDetails
         Assert.True(Daten.isCabin)
         Assert.Equal({3, 400, 300, 200, 50, 50}, {Daten.Lod(0).AnzahlLod, Daten.Lod(0).Lod0, Daten.Lod(0).Lod1, Daten.Lod(0).Lod2, Daten.Lod(0).Lod3, Daten.Lod(0).Lod4})
+        Dim Zwei = T.Modell_Auswerten(New Modellansicht.Modellansicht, Modell(Res, "Signale/Wagen.3dm", "TrackId=1", "LOD=0,1000,400,300,0,0").Replace("/", "\"), 0, True).Lod(0)
+        Assert.Equal({1, 400, 300, 0}, {Zwei.AnzahlLod, Zwei.Lod0, Zwei.Lod1, Zwei.Lod2})
         Assert.Equal({120.0F, 4, 0.5F}, {Daten.Leistung(0).fMaxSpeed, Daten.Leistung(0).iGearCnt, Daten.Leistung(0).fWheelRadius})
         Assert.Equal("Tuer", Daten.Achsen.Single().AchsenName)
         Assert.Equal("#Gueterzug", T.RMNameSuchen(New List(Of Daten_ZV) From {Zug}, 4))

@@ -107,118 +107,89 @@ Partial Public Class Tracks
 
           Dim j As Integer = DS.Route.Count
           For u As Integer = 0 To j - 1
-            ' Each pass reads the first Route element's values from the document into a new route
-            ' entry.
-            Dim DSR As New Daten_SG_Routen
-            DSR.Target = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route").@Target)
+            ' Each pass writes route u into the u-th Route element of the signal, which must exist.
+            Dim DSR As Daten_SG_Routen = DS.Route(u)
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).@Target = CStr(DSR.Target)
 
-            ' This is the reverse of the write: "." becomes the system separator so CSng parses
-            ' it. Under a German culture, "1.5" becomes "1,5".
-            DSR.Start = CSng(Replace(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route").@Start, ".", CStr(Replacer), 1))
+            ' As for the other values, the system separator becomes the document's ".". Under a
+            ' German culture, "1,5" becomes "1.5".
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).@Start = Replace(CStr(DSR.Start), Replacer, ".", 1)
 
-            DSR.StopS = CSng(Replace(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route").@Stop, ".", CStr(Replacer), 1))
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).@Stop = Replace(CStr(DSR.StopS), Replacer, ".", 1)
 
-            DSR.Color = CSng(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route").@Color)
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).@Color = Replace(CStr(DSR.Color), Replacer, ".", 1)
 
+            ' Table entries are attributes e0 to e(Count-1); SetAttributeValue creates missing ones.
             ' ------------- save the Table for Tracks ------------------ 
 
-            Dim v As Integer = _
-            CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-            Elements("Tracks").Elements("Table").@Count)
-            ' Table entries are attributes e0 to e(Count-1). A missing one throws and the function
-            ' returns -1.
+            Dim v As Integer = DSR.Tracks.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("Tracks").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-            Elements("Tracks").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.Tracks.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("Tracks").Elements("Table")(0).SetAttributeValue(s, DSR.Tracks(w))
             Next
 
 
             ' ------------- save the Table for Tracks Direction ------------------ 
 
-            v = _
-            CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-            Elements("TracksDir").Elements("Table").@Count)
+            v = DSR.TracksDir.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("TracksDir").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-            Elements("TracksDir").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.TracksDir.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("TracksDir").Elements("Table")(0).SetAttributeValue(s, DSR.TracksDir(w))
             Next
 
             ' ------------- save the Table for OpenSignal ------------------ 
 
-            v = _
-             CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-             Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-             Elements("OpenSignal").Elements("Table").@Count)
+            v = DSR.OpenSignal.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("OpenSignal").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-              Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-              Elements("OpenSignal").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.OpenSignal.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("OpenSignal").Elements("Table")(0).SetAttributeValue(s, DSR.OpenSignal(w))
             Next
 
             ' ------------- save the Table for OpenSignalStat ------------------ 
 
-            v = _
-               CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-               Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-               Elements("OpenSignalStat").Elements("Table").@Count)
-
+            v = DSR.OpenSignalStat.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("OpenSignalStat").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-              Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-              Elements("OpenSignalStat").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.OpenSignalStat.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("OpenSignalStat").Elements("Table")(0).SetAttributeValue(s, DSR.OpenSignalStat(w))
             Next
 
             ' ------------- save the Table for CloseSignal ------------------ 
 
-            v = _
-               CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-               Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-               Elements("CloseSignal").Elements("Table").@Count)
+            v = DSR.CloseSignal.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("CloseSignal").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-              Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-              Elements("CloseSignal").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.CloseSignal.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("CloseSignal").Elements("Table")(0).SetAttributeValue(s, DSR.CloseSignal(w))
             Next
 
             ' ------------- save the Table for CloseSignalStat ------------------ 
 
-            v = _
-             CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-             Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-             Elements("CloseSignalStat").Elements("Table").@Count)
+            v = DSR.CloseSignalStat.Count
+            _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+            Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("CloseSignalStat").Elements("Table")(0).@Count = CStr(v)
             For w As Integer = 0 To v - 1
               Dim s As String = "e" & CStr(w)
-              Dim t As Integer = CInt(_XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-             Elements("Meldung")(DS.SGIndex).Elements("Route"). _
-             Elements("CloseSignalStat").Elements("Table")(0).Attribute(s).Value.ToString)
-
-              DSR.CloseSignalStat.Add(t)
+              _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
+              Elements("Meldung")(DS.SGIndex).Elements("Route")(u).Elements("CloseSignalStat").Elements("Table")(0).SetAttributeValue(s, DSR.CloseSignalStat(w))
             Next
-            ' The entry is appended, so DS.Route grows by j entries per call.
-            DS.Route.Add(DSR)
           Next
 
           SG_Schreiben = 1
@@ -264,13 +235,11 @@ Partial Public Class Tracks
                                   New XAttribute("fireOnAnti", DS.fireOnAnti), _
                                   New XAttribute("clsid", DS.clsid), _
                                   New XAttribute("name", DS.name), New XAttribute("Key_Id", DS.Key_ID)))
-          ' Later children are added to the Meldung found at SGIndex, not to the element just
-          ' created.
+          ' Later children are added to the element just created, the track's last Meldung.
           _X = _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-            Elements("Meldung")(DS.SGIndex)
+            Elements("Meldung").Last()
           _X.Add(New XElement("KontaktZiel"))
-          _XE.Elements("Gleissystem")(DS.GleisSystem).Elements("Gleis")(DS.GLIndex). _
-                Elements("Meldung")(DS.SGIndex).Elements("KontaktZiel").Value = CStr(DS.KontaktZiel)
+          _X.Elements("KontaktZiel").Value = CStr(DS.KontaktZiel)
           _X.Add(New XElement("Signal", New XAttribute("stellung", DS.stellung), _
                                   New XAttribute("wirkungsdistanz", DS.wirkungsdistanz)))
           ' Only the position, contact target and signal setting are written here. Fn values and

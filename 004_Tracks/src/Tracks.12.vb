@@ -26,11 +26,11 @@ Partial Public Class Tracks
         me_zv.Gespeichert = True
 
         me_zv.ZugId = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@ZugID)
-        me_zv.Geschwindigkeit = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@Geschwindigkeit)
+        me_zv.Geschwindigkeit = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@Geschwindigkeit, ".", _I))
         me_zv.autopilot = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@autopilot)
-        me_zv.sollgeschwindigkeit = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@sollgeschwindigkeit)
-        me_zv.sollgeschwindigkeit_kp = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@sollgeschwindigkeit_kp)
-        me_zv.wirkungsdistanz = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@wirkungsdistanz)
+        me_zv.sollgeschwindigkeit = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@sollgeschwindigkeit, ".", _I))
+        me_zv.sollgeschwindigkeit_kp = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@sollgeschwindigkeit_kp, ".", _I))
+        me_zv.wirkungsdistanz = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@wirkungsdistanz, ".", _I))
         me_zv.kupplungvorn = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@kupplungvorn)
         me_zv.kupplunghinten = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@kupplunghinten)
         me_zv.Route = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).@Route)
@@ -58,15 +58,15 @@ Partial Public Class Tracks
             RM_lok = New Daten_RM
             RM_lok.clsid = _XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@clsid
             RM_lok.ausrichtung = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@ausrichtung)
-            RM_lok.bremsung = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@bremsung)
+            RM_lok.bremsung = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@bremsung, ".", _I))
             RM_lok.Flags = CInt(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@Flags)
             ' CInt rounds the parsed mass to a whole number.
             RM_lok.Masse = CInt(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@Masse, ".", _I))
             RM_lok.Reibung = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@Reibung, ".", _I))
-            RM_lok.maxbremsung = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@maxbremsung)
-            RM_lok.vUeberhang = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@vUeberhang)
-            RM_lok.hUeberhang = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@hUeberhang)
-            RM_lok.TotalDist = CSng(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@TotalDist)
+            RM_lok.maxbremsung = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@maxbremsung, ".", _I))
+            RM_lok.vUeberhang = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@vUeberhang, ".", _I))
+            RM_lok.hUeberhang = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@hUeberhang, ".", _I))
+            RM_lok.TotalDist = CSng(Replace(_XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@TotalDist, ".", _I))
             RM_lok.name = _XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@name
             RM_lok.typ = _XE.Elements("Fuhrpark").Elements("Zugverband")(_Index).Elements("Rollmaterial")(z).@typ
 
@@ -150,7 +150,7 @@ Partial Public Class Tracks
                 ' On a straight the position is start + direction × parameter. For example, Pos
                 ' (1000, 0), Dir (1, 0) and parameter 300 give X = 1300, stored as SX = 13 with Y
                 ' negated.
-                If _GU.Kruemmung = 0 And Not me_zv.parameter = 0 Then 'Gerade
+                If _GU.Kruemmung = 0 Then 'Gerade
                     Dim _X, _Y As Single
                     _X = CSng(_GU.DirX * me_zv.parameter + _GU.PosX)
                     _Y = CSng(_GU.DirY * me_zv.parameter + _GU.PosY)
@@ -179,11 +179,11 @@ Partial Public Class Tracks
                     Dim R, A, L, b_lok, x1, y1 As Single
 
                     L = CSng(_GU.Kruemmung * me_zv.parameter)
-                    ' L is the angle turned, curvature times arc length, so R = parameter / L is
-                    ' the radius 1/Kruemmung. The chord 2R·sin(L/2) runs along the start direction
+                    ' L is the angle turned, curvature times arc length, and R the radius
+                    ' 1/Kruemmung. The chord 2R·sin(L/2) runs along the start direction
                     ' rotated by L/2. For example, Kruemmung 0.001 and parameter 500 give L = 0.5
                     ' rad, R = 1000 and a chord of about 494.8.
-                    R = CSng(me_zv.parameter / L)
+                    R = CSng(1 / _GU.Kruemmung)
                     b_lok = CSng(2 * R * Sin(L / 2))
 
                     x1 = CSng((((_GU.DirX * Cos(L / 2) - _GU.DirY * Sin(L / 2)) * b_lok) + _GU.PosX) / 100.0)
@@ -196,7 +196,7 @@ Partial Public Class Tracks
                     ' This is the same arc formula for the point 200 back; like the straight case,
                     ' it runs on along the same circle past the piece ends.
                     L = CSng(_GU.Kruemmung * (me_zv.parameter - 200))
-                    R = CSng((me_zv.parameter - 200) / L)
+                    R = CSng(1 / _GU.Kruemmung)
                     b_lok = CSng(2 * R * Sin(L / 2))
 
                     x1 = CSng((((_GU.DirX * Cos(L / 2) - _GU.DirY * Sin(L / 2)) * b_lok) + _GU.PosX) / 100.0)
@@ -207,7 +207,7 @@ Partial Public Class Tracks
 
 
                     L = CSng(_GU.Kruemmung * (me_zv.parameter + 200))
-                    R = CSng((me_zv.parameter + 200) / L)
+                    R = CSng(1 / _GU.Kruemmung)
                     b_lok = CSng(2 * R * Sin(L / 2))
 
                     x1 = CSng((((_GU.DirX * Cos(L / 2) - _GU.DirY * Sin(L / 2)) * b_lok) + _GU.PosX) / 100.0)

@@ -161,6 +161,7 @@ Partial Public Class Tracks
         If Bit20 Then tmpIntTechPunktKey += 1048576
         If Bit21 Then tmpIntTechPunktKey += 2097152
         If Bit22 Then tmpIntTechPunktKey += 4194304
+        If Bit23 Then tmpIntTechPunktKey += 8388608
 
         Return tmpIntTechPunktKey
     End Function

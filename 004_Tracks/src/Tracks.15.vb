@@ -99,11 +99,12 @@ Partial Public Class Tracks
         ' Contacts with a Group above 0 start hidden, except those of type &H8000.
         If Not Value.SetType = &H8000 And Value.Group > 0 Then Value.Anzeigen = False
 
-        ' &H8000 contacts get two points offset 200 units sideways along the Steg vector.
+        ' &H8000 contacts get two points offset 200 units to either side along the Steg vector; on
+        ' curved track their radius is 200 shorter on the Steg side and 200 longer on the other.
         If Value.SetType = &H8000 Then
             Dim posw1X As Double = POsX + (200 * StegX)
             Dim posw1Y As Double = Posy + (200 * StegY)
-            Dim posW2X As Double = POsX + (200 * StegX)
+            Dim posW2X As Double = POsX + (-200 * StegX)
             Dim posW2Y As Double = Posy + (-200 * StegY)
             Dim Distanz As Single = Value.Position
             If Kruem = 0 Then
@@ -114,12 +115,12 @@ Partial Public Class Tracks
             Else
                 Dim Winkel, Rad, Bogen, Hx As Single
                 Winkel = Kruem * Distanz
-                Bogen = Distanz / Winkel - 200
+                Bogen = 1 / Kruem - 200
                 Hx = 2 * Bogen * System.Math.Sin(Winkel / 2)
                 Value.SX1 = ((RotX * System.Math.Cos(Winkel / 2) - RotY * System.Math.Sin(Winkel / 2)) * Hx + posw1X) / 100
                 Value.SY1 = ((RotY * System.Math.Cos(Winkel / 2) + RotX * System.Math.Sin(Winkel / 2)) * Hx + posw1Y) / 100 * -1
                 Winkel = Kruem * Distanz
-                Rad = Distanz / Winkel
+                Rad = 1 / Kruem + 200
                 Hx = 2 * Rad * System.Math.Sin(Winkel / 2)
                 Value.SX2 = ((RotX * System.Math.Cos(Winkel / 2) - RotY * System.Math.Sin(Winkel / 2)) * Hx + posW2X) / 100
                 Value.SY2 = ((RotY * System.Math.Cos(Winkel / 2) + RotX * System.Math.Sin(Winkel / 2)) * Hx + posW2Y) / 100 * -1
@@ -157,7 +158,7 @@ Partial Public Class Tracks
         End If
 
         ' SX/SY are set here for every contact type, replacing any value set above.
-        If Kruem = 0 And Not Value.Position = 0 Then
+        If Kruem = 0 Then
             Dim xs As Single = RotX * Value.Position + POsX
             Dim Ys As Single = RotY * Value.Position + Posy
             Value.SX = xs / 100
@@ -180,14 +181,14 @@ Partial Public Class Tracks
                 Value.SY2 = Ys / 100 * -1
             End If
         Else
-            ' On curved track the angle is curvature times distance, the radius is distance over
-            ' angle, and the chord is Hx = 2 · radius · sin(angle/2). The chord is laid along the
+            ' On curved track the angle is curvature times distance, the radius is 1 / curvature,
+            ' and the chord is Hx = 2 · radius · sin(angle/2). The chord is laid along the
             ' start direction rotated by half the angle. For example, Kruem = 0.001 and Position =
             ' 1000 give an angle of 1 rad, a radius of 1000 and Hx ≈ 958.9.
             Dim Bogenmas As Single
             Dim Hx, Bogen As Single
             Bogenmas = Kruem * Value.Position
-            Bogen = Value.Position / Bogenmas
+            Bogen = 1 / Kruem
             Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
             Dim SxP As Single = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
             Dim SyP As Single = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
@@ -195,14 +196,14 @@ Partial Public Class Tracks
             Value.SY = SyP * -1
             If Not Value.SetType = &H8000 And Not Value.SetType = &H600 And Not Value.SetType = &H500 Then
                 Bogenmas = Kruem * (Value.Position - 200)
-                Bogen = (Value.Position - 200) / Bogenmas
+                Bogen = 1 / Kruem
                 Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
                 SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
                 SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
                 Value.SX1 = SxP
                 Value.SY1 = SyP * -1
                 Bogenmas = Kruem * (Value.Position + 200)
-                Bogen = (Value.Position + 200) / Bogenmas
+                Bogen = 1 / Kruem
                 Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
                 SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
                 SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100

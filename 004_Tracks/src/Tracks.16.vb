@@ -100,7 +100,7 @@ Partial Public Class Tracks
                 ' with 3 existing contacts the new one gets index 3.
                 LI10 = _XE.<Gleissystem>(DS.GleisSystemID).<Gleis>(DS.GLIndex).<Kontakt>.Count - 1
                 Err2 = _XE.<Gleissystem>(DS.GleisSystemID).<Gleis>(DS.GLIndex).<Kontakt>(LI10)
-                Err2.Add(New XAttribute("Position", DS.Position))
+                Err2.Add(New XAttribute("Position", Replace(DS.Position, pkt, ".")))
                 Err2.Add(New XAttribute("ParaOderAnti", DS.ParaOderAnti))
                 Err2.Add(New XAttribute("fireOnPara", DS.fireOnPara))
                 Err2.Add(New XAttribute("fireOnAnti", DS.fireOnAnti))
@@ -127,7 +127,7 @@ Partial Public Class Tracks
                 Err2.Add(New XAttribute("AxisFilter", DS.AxisFiler))
                 Err2.Add(New XAttribute("NameFilter", DS.NameFiler))
                 Err2.Add(New XAttribute("TrainNewName", DS.TrainNewName))
-                Err2.Add(New XAttribute("KontaktDist", DS.KontaktDist))
+                Err2.Add(New XAttribute("KontaktDist", Replace(DS.KontaktDist, pkt, ".")))
                 Err2.Add(New XAttribute("TrainDist", DS.TrainDist))
                 Err2.Add(New XAttribute("LuaFn", DS.LuaFn))
                 Err2.Add(New XAttribute("Group", DS.Group))

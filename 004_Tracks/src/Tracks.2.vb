@@ -40,12 +40,11 @@ Partial Public Class Tracks
                     ' Funktion beginnt
                     z = z + 1
 
-                    ' Takes the text between the first space and the first "(". A FUNCTION line
-                    ' with no "(" makes pos1 zero, and Left then raises an ArgumentException.
+                    ' Takes the text between the first space and the first "(", if there is one.
                     pos1 = InStr(LTrim(strline), " ", CompareMethod.Text)
                     Return_ = Mid(LTrim(strline), pos1 + 1)
                     pos1 = InStr(LTrim(Return_), "(", CompareMethod.Text)
-                    Return_ = Left(LTrim(Return_), pos1 - 1)
+                    If pos1 > 0 Then Return_ = Left(LTrim(Return_), pos1 - 1)
                 End If
 
                 If LTrim(UCase(strline)).StartsWith("IF") = True Then
@@ -89,7 +88,7 @@ Partial Public Class Tracks
 
             strline2 = mods.ReadLine
             Dim iAt As Integer = 0
-            Dim iLength As Integer = strline2.Length
+            Dim iLength As Integer = Len(strline2)
             Dim c As Char
 
 
@@ -207,9 +206,8 @@ Partial Public Class Tracks
                                            ByVal _Liste_Splines As List(Of Daten_Gleis),
                                            ByVal _Markiert As Boolean)
 
-        ' These values are declared once for all signals and never reset per signal. A signal
-        ' whose track lookup or walk does not overwrite them works with what the previous signal
-        ' left.
+        ' These values are declared once for all signals; distanz and letzter start afresh for
+        ' each signal, so one whose track is missing or whose walk ends at the cap gets no markers.
         Dim last_distanz As Single = 0
         Dim ende As Boolean, halt As Boolean
         Dim distanz As Single
@@ -224,6 +222,8 @@ Partial Public Class Tracks
         For Each l_signal In From lsign In _Liste_Signale _
                                         Where lsign.markiert = _Markiert _
                                         Select lsign
+            distanz = 0
+            letzter = ""
 
             For Each _Gleis In From gleis In _Liste_Splines _
                                     Where gleis.GleisID = l_signal.GleisID And gleis.GleisSystemID = l_signal.GleisSystem _
@@ -463,9 +463,9 @@ Partial Public Class Tracks
                             pos_x = g.PosX + l_signal.Hofs / 2 * g.NorX
 
                             ' The track was entered at its start, so n_pos_f is already the
-                            ' position from the start.
+                            ' position from the start, and the second marker lies 280 further on.
                             pos1 = n_pos_f
-                            pos2 = n_pos_f - 280
+                            pos2 = n_pos_f + 280
 
                             If g.Kruemmung = 0 Then
                                 l_signal.SX1 = (g.DirX * pos1 + pos_x) / 100

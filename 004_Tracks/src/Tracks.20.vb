@@ -90,7 +90,7 @@ Partial Public Class Tracks
         AR.u2 = Replace(_XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).@u2, ".", Komma)
         AR.gleissystemID = _XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@gleissystemID
         AR.gleisID = _XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@gleisID
-        AR.parameter = _XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@parameter
+        AR.parameter = Replace(_XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@parameter, ".", Komma)
         AR.ausrichtung = _XE.Elements("AnimRoll").Elements("AnimElement")(_Index_1).Elements("Gleisort").@ausrichtung
 
         Dim Spline_Gefunden = From _G In _Splines
@@ -105,9 +105,8 @@ Partial Public Class Tracks
             Ry = Spline.DirY
             Rk = Spline.Kruemmung
         Next
-        ' The straight case needs both zero curvature and a nonzero parameter. Every other case
-        ' takes the curved formulas.
-        If Rk = 0 And AR.parameter <> 0 Then
+        ' Zero curvature takes the straight formulas, every other case the curved ones.
+        If Rk = 0 Then
             'gerade
             'Mitte
             singleWert = Rx * AR.parameter + PX
@@ -130,7 +129,7 @@ Partial Public Class Tracks
             'gekrümmt
             'Mitte
             Winkel = Rk * AR.parameter
-            Radius = AR.parameter / Winkel
+            Radius = 1 / Rk
             ' The chord from the track start is 2·r·sin(θ/2) long and points along the start
             ' direction turned by θ/2. For example, Rk=0.01, parameter≈157.08, Rx=1, Ry=0 and P=0
             ' give θ=π/2, r=100 and chord≈141.4. That yields SX=1 and SY=-1.
@@ -141,7 +140,7 @@ Partial Public Class Tracks
             AR.SY = Rdy * -1
             'Anfang
             WinkelBogen = Rk * (AR.parameter - 100)
-            Radius = (AR.parameter - 100 * 2) / WinkelBogen
+            Radius = 1 / Rk
             zweiRxSin = 2 * Radius * Math.Sin(WinkelBogen / 2)
             Rdx = CSng(((Rx * Math.Cos(WinkelBogen / 2) - Ry * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PX) / 100)
             Rdy = CSng(((Ry * Math.Cos(WinkelBogen / 2) + Rx * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PY) / 100)
@@ -149,7 +148,7 @@ Partial Public Class Tracks
             AR.SY1 = Rdy * -1
             'Ende
             WinkelBogen = Rk * (AR.parameter + 100)
-            Radius = (AR.parameter + 100 * 2) / WinkelBogen
+            Radius = 1 / Rk
             zweiRxSin = 2 * Radius * Math.Sin(WinkelBogen / 2)
             Rdx = CSng(((Rx * Math.Cos(WinkelBogen / 2) - Ry * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PX) / 100)
             Rdy = CSng(((Ry * Math.Cos(WinkelBogen / 2) + Rx * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PY) / 100)

@@ -27,8 +27,8 @@ Partial Public Class Tracks
                 ' count, so existing RouteId_n entries keep their numbers.
                 x = _XE.Elements("Options").@RouteItems
                 For Each Item In NewDatenAnzahl
-                    ' This is set to the full DS.Count, which includes entries marked zuLoeschen.
-                    _XE.Elements("Options").@RouteItems = DS.Count
+                    ' The count is that of the RouteId_n entries stored once this one is added.
+                    _XE.Elements("Options").@RouteItems = x + 1
                     Dim qq As List(Of XElement) = _XE.Elements("Options").ToList
                     ' Adding an attribute name that already exists throws, which returns -1.
                     ' Attributes and BereitsGespeichert flags set before the failure stay in
@@ -92,7 +92,7 @@ Partial Public Class Tracks
                 Dim x As Integer
                 x = _XE.Elements("Options").@SoundItems
                 For Each Item In NewDatenAnzahl
-                    _XE.Elements("Options").@SoundItems = DS.Count
+                    _XE.Elements("Options").@SoundItems = x + 1
                     Dim qq As List(Of XElement) = _XE.Elements("Options").ToList
                     qq(0).Add(New XAttribute("SndId_" & x, Item.ID))
                     qq(0).Add(New XAttribute("SndName_" & x, Item.Name))

@@ -5,8 +5,8 @@ Partial Public Class Tracks
     ''' <summary>
     ''' Reads one model through the late-bound reader Woher and returns a filled Daten_Modell_RM, or
     ''' Nothing when the file exists neither at Dateiname nor under the RESOURCEN.UNP folder. The
-    ''' loop below only ends once a full pass completes after GetTrackId has yielded a value other
-    ''' than -1.
+    ''' loop below ends once a full pass completes after GetTrackId has yielded a value other than
+    ''' -1, or once WarteZeit milliseconds of passes are used up; each pass starts with a new model.
     ''' </summary>
     Public Function Modell_Auswerten(ByVal Woher As Object, ByVal Dateiname As String, ByVal WarteZeit As Integer, ByVal _VonPictureScanner_Aufgerufen As Boolean)
         Dim Modell As New Daten_Modell_RM
@@ -28,10 +28,14 @@ Partial Public Class Tracks
         With Woher
             .filename = Dateiname
             .EnableAutoRotate(0)
+            Dim Gewartet As Integer = 0
             Do
+                If Gewartet > WarteZeit Then Exit Do
                 ' Every attempt waits 200 ms first, including retries after an exception, so the
                 ' reader has time to load the file set above.
                 System.Threading.Thread.Sleep(200)
+                Gewartet += 200
+                Modell = New Daten_Modell_RM
                 ' -1 marks a model that is not loaded yet. TrackId is reset on each pass so a
                 ' stale value cannot end the loop.
                 Dim TrackId As Integer = -1
@@ -61,7 +65,7 @@ Partial Public Class Tracks
                     Modell.isZugeinfluss = Zugeinfluss
 
                     ' Maps iLod2..iLod5 to levels 0..3. When iLod2 is 0, iLod1 becomes level 0. A
-                    ' level equal to the one before it, or a level 1 of 0, is cleared together
+                    ' level equal to the one before it, or a level 1 or 2 of 0, is cleared together
                     ' with all later levels. Each remaining change adds one to AnzahlLod, which
                     ' ranges from 0 to 3. Example: iLod1=1000, iLod2=400, iLod3=300, iLod4=200,
                     ' iLod5=50 gives levels 400/300/200/50, AnzahlLod 3 and Lod4 =
@@ -90,7 +94,7 @@ Partial Public Class Tracks
                     Else
                         iLod1a = 0 : iLod2a = 0 : iLod3a = 0
                     End If
-                    If iLod1a <> iLod2a Then
+                    If iLod1a <> iLod2a And iLod2a <> 0 Then
                         AnzahlLod = AnzahlLod + 1
                     Else
                         iLod2a = 0 : iLod3a = 0
@@ -345,11 +349,11 @@ Partial Public Class Tracks
                                         suiteAchse.FMin = fAxisValMin
 
                                         Dim AxisExist As Boolean = False
-                                        ' The duplicate test compares against iAxisName, the
-                                        ' cleaned name before truncation, not against neuString.
+                                        ' The duplicate test compares against neuString, the
+                                        ' name as it is stored.
                                         For i As Integer = 0 To Modell.Achsen.Count - 1
                                             Dim Nimmo As String = Modell.Achsen(i).AchsenName
-                                            If Nimmo = iAxisName Then AxisExist = True
+                                            If Nimmo = neuString Then AxisExist = True
                                         Next
 
                                         If AxisExist = False Then Modell.Achsen.Add(suiteAchse)

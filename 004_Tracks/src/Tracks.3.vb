@@ -23,8 +23,9 @@ Partial Public Class Tracks
         Dim _Ziel_Richtung As Integer = 0
         Dim _Ziel As Integer = 0
 
-        ' These values are declared outside the signal loop and are set only when a matching track
-        ' is found. Without a match, the values from the previous signal stay in effect.
+        ' These values are declared outside the signal loop. abstand and _Richtung__Fahrt_Gegen
+        ' start afresh for each signal, so one without a matching track is placed on its own track
+        ' and one whose walk ends at the cap gets no stop points from the signal before.
         Dim abstand As Single = 0
 
         Dim _Test_Wert As Boolean = True
@@ -42,6 +43,8 @@ Partial Public Class Tracks
         ' Alle Signale durchsuchen
 
         For Each _Signale In (From alleSignale As Daten_Signal In _Liste_Signale Where alleSignale.Markiert = _Markiert Select alleSignale)
+            abstand = 0
+            _Richtung__Fahrt_Gegen = ""
 
             ' Gleis finden
             For Each _Gleise In (From gl In _Liste_Splines Where gl.Markiert = _Markiert Select gl)
@@ -258,8 +261,8 @@ Partial Public Class Tracks
                     Next
 
                     _Endlos_Sperre += 1
-                    ' Stops the walk after 100 passes. If the stop was not reached by then, _Ziel
-                    ' and _Richtung__Fahrt_Gegen are not updated for this signal.
+                    ' Stops the walk after 100 passes. If the stop was not reached by then,
+                    ' _Richtung__Fahrt_Gegen stays empty and this signal gets no stop points.
                     If _Endlos_Sperre = 100 Then
                         Exit Do
                     End If
@@ -300,9 +303,9 @@ Partial Public Class Tracks
                                 Dim _b As Single = CSng((2 * _a * Math.Sin(_Break_Curve / 2)))
 
                                 _Signale.SX3 = CSng(((_Gleise.DirX * Math.Cos(_Break_Curve / 2) - _Gleise.DirY * _
-                                        Math.Sin(_Break_Curve / 2)) * _b + _a2) / 100)
+                                        Math.Sin(_Break_Curve / 2)) * _b + _a1) / 100)
                                 _Signale.SY3 = CSng(((_Gleise.DirY * Math.Cos(_Break_Curve / 2) + _Gleise.DirX * _
-                                        Math.Sin(_Break_Curve / 2)) * _b + _b2) / 100) * -1
+                                        Math.Sin(_Break_Curve / 2)) * _b + _b1) / 100) * -1
 
                                 Dim _Break_Curve1 As Single = CSng((_Gleise.Kruemmung * _dxp1))
                                 ' The offset arc uses the radius reduced by Hofs / 2, as on the
@@ -487,10 +490,9 @@ Partial Public Class Tracks
         For Each _Signale In (From alleSignale As Daten_Signal In _Liste_Signale _
                               Where alleSignale.Markiert = _Markiert Select alleSignale)
 
-            ' There is no GleisID test here. Each marked track in turn overwrites SX1 to SY2, and
-            ' the last one in list order remains.
+            ' The pole stands on the signal's own track, among the tracks selected by _Markiert.
             For Each _Gleise In (From _GleisSplines In _Liste_Splines _
-                                 Where _GleisSplines.Markiert = _Markiert _
+                                 Where _GleisSplines.Markiert = _Markiert And _GleisSplines.GleisID = _Signale.GleisID And _GleisSplines.GleisSystemID = _Signale.GleisSystem _
                                  Select _GleisSplines)
 
                 ' Signals of type "SG" get no pole points.

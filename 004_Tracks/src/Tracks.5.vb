@@ -6,8 +6,8 @@ Partial Public Class Tracks
     ''' <summary>
     ''' Writes one track piece into the layout tree. _Was selects the action: 1 updates an existing
     ''' piece, 2 removes it, 3 appends a new one. Case 1 returns 1 on success, 0 when the flags do
-    ''' not allow an update, and -1 on any error. Case 2 returns 2 when the piece is removed. Any
-    ''' other _Was value returns -1.
+    ''' not allow an update, and -1 on any error. Case 2 returns 2 when the piece is removed, case 3
+    ''' returns 3 when it is appended. Any other _Was value returns -1.
     ''' </summary>
     Public Function GL_Schreiben(ByVal _XE As XElement, ByVal DS As Daten_Gleis, ByVal _Was As Integer) As Integer
         ' Callers count track systems from 1, but ElementAtOrDefault counts from 0, so the ID is
@@ -57,7 +57,7 @@ Partial Public Class Tracks
                             _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).@TipBGCG = Replace(CStr(DS.TipBGCG), separator, ".")
                             _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).@TipBGCB = Replace(CStr(DS.TipBGCB), separator, ".")
                             _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).@TipShow = Replace(CStr(DS.TipShow), separator, ".")
-                            _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).@TipTxt = Replace(DS.TipTxt, separator, ".")
+                            _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).@TipTxt = DS.TipTxt
                         End If
                         _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(DS.Index).Elements("KontaktZiel").Value = Replace(CStr(DS.KontaktZiel), separator, ".")
                         ' The four Vektor children are matched by position only, in the order Pos,
@@ -151,6 +151,7 @@ Partial Public Class Tracks
                         Gleisanhang.Add(New XElement("Dreibein"))
                         Gleisanhang.Add(New XElement("Anfangsfuehrungsverdrehung"))
                         Gleisanhang.Add(New XElement("Charakteristik"))
+                        Gleisanhang.Add(New XElement("KontaktZiel", DS.KontaktZiel))
 
                         Gleisanhang = _XE.Elements("Gleissystem").ElementAtOrDefault(DS.GleisSystemID).Elements("Gleis").ElementAtOrDefault(Ende).Elements("Dreibein").ElementAtOrDefault(0)
                         ' The order here fixes the positions 0 to 3 that both branches use to find
@@ -190,8 +191,9 @@ Partial Public Class Tracks
                         Gleisanhang.Add(New XAttribute("Kurve", DS.Kurve))
                         Gleisanhang.Add(New XAttribute("Laenge", DS.Laenge))
 
-                        GL_Schreiben = -1
+                        GL_Schreiben = 3
 
+                        DS.GleisSystemID += 1
                         Return GL_Schreiben
                     Catch ex As Exception
                         GL_Schreiben = -1

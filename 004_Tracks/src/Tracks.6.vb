@@ -62,14 +62,13 @@ Partial Public Class Tracks
             DatenSatz_neu_GO.TipTxt = _
                 _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipTxt
 
-            ' These three colour values are converted without swapping the decimal separator,
-            ' unlike the Dreibein values.
-            DatenSatz_neu_GO.TipBGCR = CSng( _
-                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCR)
-            DatenSatz_neu_GO.TipBGCG = CSng( _
-                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCG)
-            DatenSatz_neu_GO.TipBGCB = CSng( _
-                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCB)
+            ' Like the Dreibein values, these colour values get the culture's decimal separator.
+            DatenSatz_neu_GO.TipBGCR = CSng(Replace( _
+                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCR, ".", dezimalkomma))
+            DatenSatz_neu_GO.TipBGCG = CSng(Replace( _
+                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCG, ".", dezimalkomma))
+            DatenSatz_neu_GO.TipBGCB = CSng(Replace( _
+                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@TipBGCB, ".", dezimalkomma))
 
             DatenSatz_neu_GO.Smoke = CInt( _
                 _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@Smoke)
@@ -80,8 +79,8 @@ Partial Public Class Tracks
             DatenSatz_neu_GO.ImmoIdx = CInt( _
                 _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@ImmoIdx)
 
-            DatenSatz_neu_GO.Swim = CSng( _
-                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@Swim)
+            DatenSatz_neu_GO.Swim = CSng(Replace( _
+                _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@Swim, ".", dezimalkomma))
 
             DatenSatz_neu_GO.DisableShadow = CInt( _
                 _XE.Elements("Gebaeudesammlung")(_Index_GO).Elements("Immobile")(_Index_IM).@DisableShadow)

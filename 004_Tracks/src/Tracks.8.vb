@@ -71,10 +71,10 @@ Partial Public Class Tracks
             _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort")(0).@parameter = Replace(_Daten.Gleisort_parameter, _chrTC, ".")
             _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort")(0).@ausrichtung = Replace(_Daten.Gleisort_ausrichtung, _chrTC, ".")
 
-            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@gleissystemID = Replace(_Daten.Gleisort_GleissystemID, _chrTC, ".")
-            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@gleisID = Replace(_Daten.Gleisort_gleisID, _chrTC, ".")
-            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@parameter = Replace(_Daten.Gleisort_parameter, _chrTC, ".")
-            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@ausrichtung = Replace(_Daten.Gleisort_ausrichtung, _chrTC, ".")
+            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@gleissystemID = Replace(_Daten.Gleisort2_GleissystemID, _chrTC, ".")
+            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@gleisID = Replace(_Daten.Gleisort2_gleisID, _chrTC, ".")
+            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@parameter = Replace(_Daten.Gleisort2_parameter, _chrTC, ".")
+            _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Gleisort2")(0).@ausrichtung = Replace(_Daten.Gleisort2_ausrichtung, _chrTC, ".")
 
             _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Look1")(0).@x = Replace(_Daten.Look1_x, _chrTC, ".")
             _XE.Elements("Kamera3D").Elements("Kammera")(_Index).Elements("Look1")(0).@y = Replace(_Daten.Look1_y, _chrTC, ".")

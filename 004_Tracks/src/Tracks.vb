@@ -74,7 +74,7 @@ Partial Public Class Tracks
                                 ' vector. Example: Kruemmung 0.001 and distance 1000 give angle 1,
                                 ' radius 1000 and chord 2000 × sin(0.5) ≈ 959.
                                 Dim _W As Single = ER.Kruemmung * _Z_Punkt
-                                Dim _L As Single = _Z_Punkt / _W
+                                Dim _L As Single = 1 / ER.Kruemmung
                                 Dim _Tx As Single = (2 * _L * Math.Sin(_W / 2))
                                 Dim Nx As Single = (((ER.DirX * Math.Cos(_W / 2)) - (ER.DirY * Math.Sin(_W / 2))) * _Tx + ER.PosX) / 100
                                 Dim Ny As Single = (((ER.DirY * Math.Cos(_W / 2)) + (ER.DirX * Math.Sin(_W / 2))) * _Tx + ER.PosY) / 100
@@ -91,7 +91,7 @@ Partial Public Class Tracks
                                 ER.SY2 = ((_S_Punkt / 100 * ER.DirY) + ER.PosY / 100) * -1
                             Else
                                 Dim _W As Single = ER.Kruemmung * _S_Punkt
-                                Dim _L As Single = _S_Punkt / _W
+                                Dim _L As Single = 1 / ER.Kruemmung
                                 Dim _Tx As Single = (2 * _L * Math.Sin(_W / 2))
                                 Dim Nx As Single = (((ER.DirX * Math.Cos(_W / 2)) - (ER.DirY * Math.Sin(_W / 2))) * _Tx + ER.PosX) / 100
                                 Dim Ny As Single = (((ER.DirY * Math.Cos(_W / 2)) + (ER.DirX * Math.Sin(_W / 2))) * _Tx + ER.PosY) / 100
@@ -120,8 +120,8 @@ Partial Public Class Tracks
                                 ER.SX1 = Xc / 100
                                 ER.SY1 = Yc / 100 * -1
                             Else
-                                Dim _W As Single = ER.Kruemmung * ER.Laenge
-                                Dim _L As Single = ER.Laenge / _W
+                                Dim _W As Single = ER.Kruemmung * _Z_Punkt
+                                Dim _L As Single = 1 / ER.Kruemmung
                                 Dim _Tx As Single = (2 * _L * Math.Sin(_W / 2))
                                 Dim Nx As Single = (((ER.DirX * Math.Cos(_W / 2)) - (ER.DirY * Math.Sin(_W / 2))) * _Tx + ER.PosX) / 100
                                 Dim Ny As Single = (((ER.DirY * Math.Cos(_W / 2)) + (ER.DirX * Math.Sin(_W / 2))) * _Tx + ER.PosY) / 100
@@ -143,7 +143,7 @@ Partial Public Class Tracks
                                 ER.SY2 = ((ER.Laenge / 100 * ER.DirY) + ER.PosY / 100) * -1
                             Else
                                 Dim _W As Single = ER.Kruemmung * _S_Punkt
-                                Dim _L As Single = _S_Punkt / _W
+                                Dim _L As Single = 1 / ER.Kruemmung
                                 Dim _Tx As Single = (2 * _L * Math.Sin(_W / 2))
                                 Dim Nx As Single = (((ER.DirX * Math.Cos(_W / 2)) - (ER.DirY * Math.Sin(_W / 2))) * _Tx + ER.PosX) / 100
                                 Dim Ny As Single = (((ER.DirY * Math.Cos(_W / 2)) + (ER.DirX * Math.Sin(_W / 2))) * _Tx + ER.PosY) / 100
@@ -173,6 +173,7 @@ Partial Public Class Tracks
         'Wenn nicht gefunden, dann neu erzeugen und der Liste hinzufügen
         If Treffer = False Then
             'Erst die Groesste Key_ID finden und einen höher nehmen
+            KeyID = 1
             For Each EinSound In (From CB In _LS Where CB.ID > 0)
                 If EinSound.ID > SoundID Then
                     SoundID = EinSound.ID
@@ -232,7 +233,7 @@ Partial Public Class Tracks
             Dim Wert As Single
             Dim xx As Single
             Dim Xc, Yc, radius, bogenlaenge, Nx, Ny As Single
-            If Kruemmung = 0 And _DS.Position <> 0 Then
+            If Kruemmung = 0 Then
                 xx = DirX * _DS.Position + PosX
                 Yc = DirY * _DS.Position + PosY
                 _DS.SX = xx / 100
@@ -251,21 +252,21 @@ Partial Public Class Tracks
                 _DS.SY2 = Yc / 100 * -1
             Else
                 bogenlaenge = Kruemmung * _DS.Position
-                radius = _DS.Position / bogenlaenge
+                radius = 1 / Kruemmung
                 Xc = 2 * radius * Math.Sin(bogenlaenge / 2)
                 Nx = (((DirX * Math.Cos(bogenlaenge / 2)) - (DirY * Math.Sin(bogenlaenge / 2))) * Xc + PosX) / 100
                 Ny = (((DirY * Math.Cos(bogenlaenge / 2)) + (DirX * Math.Sin(bogenlaenge / 2))) * Xc + PosY) / 100
                 _DS.SX = Nx
                 _DS.SY = Ny * -1
                 bogenlaenge = Kruemmung * (_DS.Position - 200)
-                radius = (_DS.Position - 200) / bogenlaenge
+                radius = 1 / Kruemmung
                 Xc = 2 * radius * Math.Sin(bogenlaenge / 2)
                 Nx = (((DirX * Math.Cos(bogenlaenge / 2)) - (DirY * Math.Sin(bogenlaenge / 2))) * Xc + PosX) / 100
                 Ny = (((DirY * Math.Cos(bogenlaenge / 2)) + (DirX * Math.Sin(bogenlaenge / 2))) * Xc + PosY) / 100
                 _DS.SX1 = Nx
                 _DS.SY1 = Ny * -1
                 bogenlaenge = Kruemmung * (_DS.Position + 200)
-                radius = (_DS.Position + 200) / bogenlaenge
+                radius = 1 / Kruemmung
                 Xc = 2 * radius * Math.Sin(bogenlaenge / 2)
                 Nx = (((DirX * Math.Cos(bogenlaenge / 2)) - (DirY * Math.Sin(bogenlaenge / 2))) * Xc + PosX) / 100
                 Ny = (((DirY * Math.Cos(bogenlaenge / 2)) + (DirX * Math.Sin(bogenlaenge / 2))) * Xc + PosY) / 100
