@@ -220,6 +220,7 @@ Partial Public Class EepInstallLocator
                 Dim DateiPfad As String = Nothing
                 Dim Dateiname As String = ""
                 Dim Original As String = ""
+                Dim GespeicherterPfad As String = Temp(1)
 
                 'Die H(GK3)-Verzeichnisse kommen zueinander -----------------------------------
                 If Temp(0).Contains("_HD(GK3)") Then
@@ -228,6 +229,7 @@ Partial Public Class EepInstallLocator
                     ' characters, upper-cased, with .3DM swapped for .INI.
                     Dateiname = Replace(UCase(Temp(1)), ".3DM", ".INI")
                     Temp(1) = Replace(Temp(1), "�", "ü")
+                    GespeicherterPfad = Temp(1)
 
                     If System.IO.File.Exists(ResourcenPfad & Temp(1)) = True Then DateiPfad = IniModellLesen(ResourcenPfad & Temp(1))
                     ' This runs after the plain path check, so when both files exist the name
@@ -266,7 +268,7 @@ Partial Public Class EepInstallLocator
                     SQL_Command.CommandText = "UPDATE DB_KAT SET sName = @Neu WHERE sPath = @Alt"
                     SQL_Command.Parameters.Clear()
                     SQL_Command.Parameters.AddWithValue("@Neu", DateiPfad)
-                    SQL_Command.Parameters.AddWithValue("@Alt", If(Temp(0).Contains("_HD(GK3)"), Replace(Temp(1), "�", "ü"), Temp(1)))
+                    SQL_Command.Parameters.AddWithValue("@Alt", GespeicherterPfad)
                     SQL_Command.ExecuteNonQuery()
                 End If
             End If

@@ -180,20 +180,18 @@ Partial Public Class EepInstallLocator
 
                 ' Each renumbered entry in turn; names are compared exactly, as "_" is common in them.
                 For Each Paar In Umbenannt
-                    FilterSection_OLD = Paar(0)
-                    FilterSection_NEW = Paar(1)
                     mySQLcmd = mySQLConnection.CreateCommand()
 
                     mySQLcmd.CommandText = "UPDATE DB_KAT SET sSection = @SectionNeu WHERE sPath = @SectionAlt;"
-                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
-                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
+                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", Paar(1))
+                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", Paar(0))
                     mySQLcmd.ExecuteNonQuery()
 
                     mySQLcmd = mySQLConnection.CreateCommand()
 
                     mySQLcmd.CommandText = "UPDATE Models SET sSection = @SectionNeu WHERE sPath = @SectionAlt;"
-                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", FilterSection_NEW)
-                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", FilterSection_OLD)
+                    mySQLcmd.Parameters.AddWithValue("@SectionNeu", Paar(1))
+                    mySQLcmd.Parameters.AddWithValue("@SectionAlt", Paar(0))
                     mySQLcmd.ExecuteNonQuery()
                 Next
             End Using

@@ -196,7 +196,6 @@ Partial Public Class Tracks
                     ' This is the same arc formula for the point 200 back; like the straight case,
                     ' it runs on along the same circle past the piece ends.
                     L = CSng(_GU.Kruemmung * (me_zv.parameter - 200))
-                    R = CSng(1 / _GU.Kruemmung)
                     b_lok = CSng(2 * R * Sin(L / 2))
 
                     x1 = CSng((((_GU.DirX * Cos(L / 2) - _GU.DirY * Sin(L / 2)) * b_lok) + _GU.PosX) / 100.0)
@@ -207,7 +206,6 @@ Partial Public Class Tracks
 
 
                     L = CSng(_GU.Kruemmung * (me_zv.parameter + 200))
-                    R = CSng(1 / _GU.Kruemmung)
                     b_lok = CSng(2 * R * Sin(L / 2))
 
                     x1 = CSng((((_GU.DirX * Cos(L / 2) - _GU.DirY * Sin(L / 2)) * b_lok) + _GU.PosX) / 100.0)

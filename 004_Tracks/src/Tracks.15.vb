@@ -196,14 +196,12 @@ Partial Public Class Tracks
             Value.SY = SyP * -1
             If Not Value.SetType = &H8000 And Not Value.SetType = &H600 And Not Value.SetType = &H500 Then
                 Bogenmas = Kruem * (Value.Position - 200)
-                Bogen = 1 / Kruem
                 Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
                 SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
                 SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
                 Value.SX1 = SxP
                 Value.SY1 = SyP * -1
                 Bogenmas = Kruem * (Value.Position + 200)
-                Bogen = 1 / Kruem
                 Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
                 SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
                 SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100

@@ -140,7 +140,6 @@ Partial Public Class Tracks
             AR.SY = Rdy * -1
             'Anfang
             WinkelBogen = Rk * (AR.parameter - 100)
-            Radius = 1 / Rk
             zweiRxSin = 2 * Radius * Math.Sin(WinkelBogen / 2)
             Rdx = CSng(((Rx * Math.Cos(WinkelBogen / 2) - Ry * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PX) / 100)
             Rdy = CSng(((Ry * Math.Cos(WinkelBogen / 2) + Rx * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PY) / 100)
@@ -148,7 +147,6 @@ Partial Public Class Tracks
             AR.SY1 = Rdy * -1
             'Ende
             WinkelBogen = Rk * (AR.parameter + 100)
-            Radius = 1 / Rk
             zweiRxSin = 2 * Radius * Math.Sin(WinkelBogen / 2)
             Rdx = CSng(((Rx * Math.Cos(WinkelBogen / 2) - Ry * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PX) / 100)
             Rdy = CSng(((Ry * Math.Cos(WinkelBogen / 2) + Rx * Math.Sin(WinkelBogen / 2)) * zweiRxSin + PY) / 100)

@@ -259,14 +259,12 @@ Partial Public Class Tracks
                 _DS.SX = Nx
                 _DS.SY = Ny * -1
                 bogenlaenge = Kruemmung * (_DS.Position - 200)
-                radius = 1 / Kruemmung
                 Xc = 2 * radius * Math.Sin(bogenlaenge / 2)
                 Nx = (((DirX * Math.Cos(bogenlaenge / 2)) - (DirY * Math.Sin(bogenlaenge / 2))) * Xc + PosX) / 100
                 Ny = (((DirY * Math.Cos(bogenlaenge / 2)) + (DirX * Math.Sin(bogenlaenge / 2))) * Xc + PosY) / 100
                 _DS.SX1 = Nx
                 _DS.SY1 = Ny * -1
                 bogenlaenge = Kruemmung * (_DS.Position + 200)
-                radius = 1 / Kruemmung
                 Xc = 2 * radius * Math.Sin(bogenlaenge / 2)
                 Nx = (((DirX * Math.Cos(bogenlaenge / 2)) - (DirY * Math.Sin(bogenlaenge / 2))) * Xc + PosX) / 100
                 Ny = (((DirY * Math.Cos(bogenlaenge / 2)) + (DirX * Math.Sin(bogenlaenge / 2))) * Xc + PosY) / 100
