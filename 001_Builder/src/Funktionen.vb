@@ -34,17 +34,16 @@ As Integer
 
     Public Function TreeLesen(_EEPResPath As String) As List(Of Daten_Tree)
         Dim Trees As New List(Of Daten_Tree)
-        Dim Tr As New Daten_Tree
 
         Dim _ResPath As String
         _ResPath = _EEPResPath & "\Categories\Static_Structures"
 
-        Dim sI2 As String
-        Dim lFileCount, iStr2 As Integer
-        Dim sAppName, sINIFile, sFileName As String
+        Dim sPuffer As String
+        Dim lFileCount, iLaenge As Integer
+        Dim sNummer, sINIFile, sSchluessel As String
 
         Dim Filelist As New List(Of String)
-        Dim Tree As String = ""
+        Dim DateiName As String = ""
 
         If My.Computer.FileSystem.DirectoryExists(_ResPath) = True Then
             sINIFile = _ResPath & "\index.ini"
@@ -52,41 +51,37 @@ As Integer
             ' Reads keys File00 to File300 of the TreeOrder section. From 100 on, "00" still
             ' yields three digits, for example File150.
             For lFileCount = 0 To 300
-                sI2 = New String(" "c, 1024)
-                iStr2 = 0
-                sAppName = Format(lFileCount, "00")
-                sFileName = "File" & sAppName
-                iStr2 = GetPrivateProfileString("TreeOrder", sFileName, vbNullString, sI2, sI2.Length, sINIFile)
-                Tree = UCase(Left(sI2, iStr2))
+                sPuffer = New String(" "c, 1024)
+                sNummer = Format(lFileCount, "00")
+                sSchluessel = "File" & sNummer
+                iLaenge = GetPrivateProfileString("TreeOrder", sSchluessel, vbNullString, sPuffer, sPuffer.Length, sINIFile)
+                DateiName = UCase(Left(sPuffer, iLaenge))
 
                 ' The comparison is case-insensitive, but the list keeps the name as written in
                 ' index.ini.
-                If Tree <> "EMPTYLINE.INF" And Tree <> "SOURCES.INF" And Tree <> "" Then
-                    Filelist.Add(Left(sI2, iStr2))
+                If DateiName <> "EMPTYLINE.INF" And DateiName <> "SOURCES.INF" And DateiName <> "" Then
+                    Filelist.Add(Left(sPuffer, iLaenge))
                 End If
             Next lFileCount
         End If
 
         Dim Bez As String
-        Dim Bez_Inf As String
         Dim IniFile As StreamReader
         Dim i As Integer
         Dim ii As Integer
-        Dim iStr As Integer
-        Dim sAppName2, sStr, sStr2 As String
+        Dim sNummer2, sName, sAbschnitt As String
         Dim CD_In As Boolean = False
 
-        For Each AppName In Filelist
+        For Each InfDatei In Filelist
 
             Bez = ""
-            Bez_Inf = ""
 
             ' This check is case-sensitive, unlike the filter above.
-            If AppName = "CDIn" Then
+            If InfDatei = "CDIn" Then
                 CD_In = True
             Else
 
-                IniFile = New StreamReader(_ResPath & "\" & AppName)
+                IniFile = New StreamReader(_ResPath & "\" & InfDatei)
                 Bez = IniFile.ReadLine
                 Bez = Replace(Bez, "[", "")
                 Bez = Replace(Bez, "]", "")
@@ -101,16 +96,14 @@ As Integer
                 ' ends the scan, so the numbering must have no gaps.
                 For i = 0 To 300
 
-                    sI2 = New String(" "c, 1024)
-                    iStr2 = 0
-                    sAppName2 = Format(i, "00")
-                    sStr2 = Bez & sAppName2
-                    iStr2 = GetPrivateProfileString(sStr2, "Name_GER", vbNullString, sI2, sI2.Length, _ResPath & "\" & AppName)
-                    sStr = Left(sI2, iStr2)
+                    sPuffer = New String(" "c, 1024)
+                    sNummer2 = Format(i, "00")
+                    sAbschnitt = Bez & sNummer2
+                    iLaenge = GetPrivateProfileString(sAbschnitt, "Name_GER", vbNullString, sPuffer, sPuffer.Length, _ResPath & "\" & InfDatei)
+                    sName = Left(sPuffer, iLaenge)
 
-                    If sStr = "" Then Exit For
-                    Tr = New Daten_Tree With {.Datei = AppName, .Abschnitt = sStr2, .Name = sStr}
-                    Trees.Add(Tr)
+                    If sName = "" Then Exit For
+                    Trees.Add(New Daten_Tree With {.Datei = InfDatei, .Abschnitt = sAbschnitt, .Name = sName})
 
                 Next i
             End If
@@ -171,7 +164,6 @@ As Integer
         Dim d As Integer = 1
         Dim s As Integer = 1
         Dim j As Integer
-        Dim h As Boolean
         Dim i As Integer
 
         ' The loop runs _Dann + 16 times, doubling s each time.
@@ -181,8 +173,7 @@ As Integer
         Next
         ' Bits 16 and above of _Wenn are ignored.
         For i = 0 To 15
-            h = TestBit(_Wenn, i)
-            If h = True Then _Erg = _Erg + d
+            If TestBit(_Wenn, i) Then _Erg = _Erg + d
             d = d * 2
         Next
         Return _Erg
@@ -197,9 +188,7 @@ As Integer
         Dim wert As Integer
         Dim _Erg As Integer = 0
         Dim i As Integer
-        Dim ii As Integer
         Dim anz As Integer = 0
-        Dim anz1 As Integer = 0
         Dim bez(40) As Byte
 
         For i = 0 To 40
@@ -212,8 +201,6 @@ As Integer
         If _Bit2 < 0 Then
             _Bit2 = _Bit2 * -1
         End If
-
-        Dim z As Integer = 0
 
         For i = _Bit1 To _Bit2
             anz = anz + 1
@@ -261,16 +248,14 @@ As Integer
 
         Dim Out As New List(Of String)
 
-        Dim Name_ As String = _FileName
-
         Dim sw As String
 
         For x = 1 To 4
             sw = ""
-            If x = 1 Then sw = Lesen("SW_" & _ID, "A", Name_)
-            If x = 2 Then sw = Lesen("SW_" & _ID, "B", Name_)
-            If x = 3 Then sw = Lesen("SW_" & _ID, "C", Name_)
-            If x = 4 Then sw = Lesen("SW_" & _ID, "D", Name_)
+            If x = 1 Then sw = Lesen("SW_" & _ID, "A", _FileName)
+            If x = 2 Then sw = Lesen("SW_" & _ID, "B", _FileName)
+            If x = 3 Then sw = Lesen("SW_" & _ID, "C", _FileName)
+            If x = 4 Then sw = Lesen("SW_" & _ID, "D", _FileName)
             Out.Add(sw)
         Next
 
@@ -284,8 +269,6 @@ As Integer
     ''' contiguous from M0.
     ''' </summary>
     Public Function Language_Datei_Lesen(_FileName) As List(Of String)
-        Dim Name_ As String = _FileName
-        Dim li As String = ""
         Dim Liste As New List(Of String)
         Dim ss As String
         Dim zahl As String = ""
@@ -307,7 +290,7 @@ As Integer
                 zahl = Format(i, "0")
             End If
 
-            ss = Lesen("Text", "M" & zahl, Name_)
+            ss = Lesen("Text", "M" & zahl, _FileName)
             If ss = "" Then
                 Exit For
             End If
@@ -326,15 +309,12 @@ As Integer
     ''' </summary>
     Public Function Lesen(ByRef _AppName As String, ByVal _Schluessel As String, ByVal _Datei As String) As String
 
-        Dim ret As String = ""
-        Dim iStr As Integer
+        Dim iLaenge As Integer
 
-        Dim sI2 As String = New String(" "c, 1024)
+        Dim sPuffer As String = New String(" "c, 1024)
 
-        iStr = 0
-        iStr = GetPrivateProfileString(_AppName, _Schluessel, vbNullString, sI2, sI2.Length, _Datei)
-        ret = Left(sI2, iStr)
-        Return ret
+        iLaenge = GetPrivateProfileString(_AppName, _Schluessel, vbNullString, sPuffer, sPuffer.Length, _Datei)
+        Return Left(sPuffer, iLaenge)
 
     End Function
 
