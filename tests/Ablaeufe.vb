@@ -26,8 +26,8 @@ Public Module Ablaeufe
 
     Private Sub Druecken(K As Panel, Optional Taste As MouseButtons = MouseButtons.Left)
         Dim Maus As New MouseEventArgs(Taste, 1, 5, 5, 0)
-        F.AKTION_BUTTON1_MOUESEDOWN(K, Maus)
-        F.AKTION_BUTTON_MOUESEUP(K, Maus)
+        F.AKTION_BUTTON_MOUSEDOWN(K, Maus)
+        F.AKTION_BUTTON_MOUSEUP(K, Maus)
     End Sub
 
     ''' <summary>

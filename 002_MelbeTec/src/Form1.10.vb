@@ -118,5 +118,5 @@ End Class
 Public Class Daten_Z1
     Public Radius As Double
     Public ZuordnungAusGleis As String
-    Public GlisID As Integer
+    Public GleisID As Integer
 End Class

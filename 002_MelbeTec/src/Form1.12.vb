@@ -8,7 +8,7 @@ Partial Public Class Form1
     ''' only marked red for copying and deleting. Otherwise it becomes the current tile, and the
     ''' right button opens the tile menu.
     ''' </summary>
-    Public Sub AKTION_BUTTON1_MOUESEDOWN(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Public Sub AKTION_BUTTON_MOUSEDOWN(ByVal sender As Object, ByVal e As MouseEventArgs)
         If _ShiftGedrueckt Then
             sender.BackColor = Color.Red
             Exit Sub
@@ -28,7 +28,7 @@ Partial Public Class Form1
     ''' of the current tab (Layer): tracks into slot 1, signals into the marked slot 2 to 4 with
     ''' their slot image, the fourth tab into slot 5.
     ''' </summary>
-    Public Sub AKTION_BUTTON_MOUESEUP(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub AKTION_BUTTON_MOUSEUP(ByVal sender As Object, ByVal e As EventArgs)
         Dim Maus = TryCast(e, MouseEventArgs)
         If IMG Is Nothing Or _ShiftGedrueckt Or (Maus IsNot Nothing AndAlso Maus.Button <> MouseButtons.Left) Then Exit Sub
 

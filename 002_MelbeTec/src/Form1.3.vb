@@ -5,7 +5,6 @@ Imports System.Runtime.InteropServices
 Imports MelbeTec.Module1
 Imports System.Threading.Thread
 Imports MyFunc
-Imports MyFunc.MyFunc
 Imports Builder
 Imports Tracks
 
@@ -122,9 +121,7 @@ Partial Public Class Form1
         ' load as the start phase.
         _StartPhase = True
 
-        Dim neuDaten_Start As New Daten_Start()
-
-        neuDaten_Start = MF.StartNeu(EEPVersion)
+        Dim neuDaten_Start As Daten_Start = MF.StartNeu(EEPVersion)
 
         ' The fields of Start used below are: 0, the simulator folder; 1, the resource folder; 5,
         ' the layout file. A result with only one field takes the Else branch, which ends the
@@ -300,29 +297,8 @@ Partial Public Class Form1
         End If
         xlDatei = XElement.Load(Start(5))
 
-        Dim farbeRand = {215, 0, 0}
-        Dim farbeDefekt = {255, 50, 50}
-        Dim farbefCurrent = {farbeRand(0), farbeRand(1), farbeRand(2)}
-        Dim xfarbeRand = {150, 0, 0}
-        Dim xfarbeDefekt = {255, 50, 50}
-        Dim xfarbefCurrent = {xfarbeRand(0), xfarbeRand(1), xfarbeRand(2)}
-        Dim farbeStrecke = {1, 0, 1}
-        Dim farbeWeiche = {10, 50, 50}
-        Dim ModulFarbe = {farbeStrecke(0), farbeStrecke(1), farbeStrecke(2)}
-        Dim farbeVerbindung = {100, 0, 0}
-        Dim Verbindungsfarbe = {120, 50, 10}
-        Dim ModulVerbindung = {farbeVerbindung(0), farbeVerbindung(1), farbeVerbindung(2)}
-        Dim farbeLokstrecke = {0, 0, 245}
-        Dim farbeGleiseFeststrecke = {10, 50, 254}
-        Dim farbeBstrecke = {farbeLokstrecke(0), farbeLokstrecke(1), farbeLokstrecke(2)}
-
-        'Gleise geschlossen
-        Dim Gleis_Strecke_Fest = {0, 220, 0}
-        Dim Gleise_Strecke_Fest = {20, 255, 50}
-
-        ' The Current arrays start as separate copies, so stepping them leaves the Fest arrays as
-        ' the fixed starting colors.
-        Dim Gleis_Strecke_Current = {Gleis_Strecke_Fest(0), Gleis_Strecke_Fest(1), Gleis_Strecke_Fest(2)}
+        ' The Current array starts as a separate copy, so stepping it leaves the Fest arrays as the
+        ' fixed starting colors.
         Dim Gleis_Diesel_Fest = {0, 100, 100}
         Dim Gleise_Diesel_Fest = {0, 110, 150}
 
@@ -451,8 +427,8 @@ Partial Public Class Form1
                     .Size = New Point(GrBerechnen(GroesseX, CInt(ZoomStufe)), GrBerechnen(GroesseY, CInt(ZoomStufe)))
                     .Parent = Panel2
 
-                    AddHandler .MouseUp, AddressOf AKTION_BUTTON_MOUESEUP
-                    AddHandler .MouseDown, AddressOf AKTION_BUTTON1_MOUESEDOWN
+                    AddHandler .MouseUp, AddressOf AKTION_BUTTON_MOUSEUP
+                    AddHandler .MouseDown, AddressOf AKTION_BUTTON_MOUSEDOWN
 
                     .BackgroundImage = Nothing
                     .BackgroundImageLayout = ImageLayout.Stretch

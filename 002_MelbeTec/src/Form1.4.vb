@@ -2,10 +2,7 @@ Imports System.Data.SQLite
 Imports System.Drawing.Imaging
 Imports System.Math
 Imports System.Runtime.InteropServices
-Imports Builder.Modul_Ellipse
-Imports Builder.ModulGleis
 Imports Tracks
-Imports MelbeTec.My.Functions
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -20,17 +17,17 @@ Partial Public Class Form1
         Dim Bol_Ende, Bol_geradeStrecke As Boolean
         Dim Int_NextGleisID As Integer
         Dim refSignalDistanz As Single = 0
-        Dim dazu As Single
+        Dim DistanzImGleis As Single
         Int_NextGleisID = 0
-        Dim dazu2 As Integer
-        Dim dazu1 As Single
-        Dim zweitesMal As String
-        Dim Bereich As Integer = 0
+        Dim ZielGleisID As Integer
+        Dim ZielDistanz As Single
+        Dim ZielEinfahrt As String
+        Dim VorherigesGleis As Integer = 0
         Bol_Ende = True
         Bol_geradeStrecke = True
-        dazu2 = 0
-        zweitesMal = ""
-        dazu1 = 0
+        ZielGleisID = 0
+        ZielEinfahrt = ""
+        ZielDistanz = 0
 
 
         'Prüfen ob NächstesGleis Gleis oder Abzweig ist
@@ -49,9 +46,9 @@ Partial Public Class Form1
                             ' this track.
                             refSignalDistanz = sg.wirkungsdistanz - (item.Laenge - sg.Position) 'Position wird abgezogen und zur Distanz zugezählt
                             Int_NextGleisID = item.Fahrt
-                            ' Bereich records the track just left. The walk below uses it to tell
-                            ' which end of the next track it enters through.
-                            Bereich = item.GleisID
+                            ' VorherigesGleis records the track just left. The walk below uses it to
+                            ' tell which end of the next track it enters through.
+                            VorherigesGleis = item.GleisID
                         Else
                             If item.Anfang = 0 Then
                                 Bol_geradeStrecke = False
@@ -61,7 +58,7 @@ Partial Public Class Form1
                             ' left and the walk continues at item.Anfang.
                             refSignalDistanz = sg.wirkungsdistanz - sg.Position
                             Int_NextGleisID = item.Anfang
-                            Bereich = item.GleisID
+                            VorherigesGleis = item.GleisID
                         End If
                         Exit For
                     End If
@@ -112,9 +109,6 @@ Partial Public Class Form1
 
 
                 If Bol_Ende = True Then
-                    If sg.Key_ID = 14 Or sg.Key_ID = 15 Then 'Schallemitter
-                        Dim EE = ""
-                    End If
                     For Each item In Liste_Gleise
                         'Startsignal fertig berechnet
                         If item.GleisID = sg.GleisID And item.GleisSystemID = _SystemID Then
@@ -135,27 +129,27 @@ Partial Public Class Form1
                                 ' is zero, so straight tracks need this branch. R is read only in
                                 ' the curved branch.
                                 If item.Kruemmung = 0 Then
-                                    Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                    Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                    sg1.SX = Xr79 / 100
-                                    sg1.SY = (Yr79 / 100) * (-1)
+                                    Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                    Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                    sg1.SX = XGerade / 100
+                                    sg1.SY = (YGerade / 100) * (-1)
 
 
                                     ' The second point is 280 back towards the signal. SX/SY and
                                     ' SX1/SY1 together give the direction used for the tilt.
                                     Dim GLR2 = GLR - 280
-                                    Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                    Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                    sg1.SX1 = Xr792 / 100
-                                    sg1.SY1 = (Yr792 / 100) * (-1)
+                                    Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                    Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                    sg1.SX1 = XGerade2 / 100
+                                    sg1.SY1 = (YGerade2 / 100) * (-1)
                                 Else
                                     ' Lje is the arc angle and R is GLR / Lje plus the offset. The
                                     ' point is the chord 2*R*sin(Lje/2), rotated from DirX/DirY by
                                     ' half the angle. Example: Kruemmung 0.001 and GLR 500 give
                                     ' Lje 0.5, R 1150 and a chord of about 569.
-                                    Dim lol As Single = (2 * R * Sin(Lje / 2))
-                                    Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                    Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                    Dim Sehne As Single = (2 * R * Sin(Lje / 2))
+                                    Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                    Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                     sg1.SX = Xr
                                     sg1.SY = Yr * (-1)
 
@@ -165,9 +159,9 @@ Partial Public Class Form1
                                     Dim R2 = GLR2 / Lje2
                                     R2 = R2 + 150
 
-                                    Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                    Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                    Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                    Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                    Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                    Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                     sg1.SX1 = Xr2
                                     sg1.SY1 = Yr2 * (-1) 'Stein checken
                                 End If
@@ -183,21 +177,21 @@ Partial Public Class Form1
                                 Dim R = GLR / Lje + 150
 
                                 If item.Kruemmung = 0 Then
-                                    Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                    Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                    sg1.SX = Xr79 / 100
-                                    sg1.SY = (Yr79 / 100) * (-1)
+                                    Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                    Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                    sg1.SX = XGerade / 100
+                                    sg1.SY = (YGerade / 100) * (-1)
 
                                     Dim GLR2 = GLR + 280
-                                    Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                    Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                    sg1.SX1 = Xr792 / 100
-                                    sg1.SY1 = (Yr792 / 100) * (-1)
+                                    Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                    Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                    sg1.SX1 = XGerade2 / 100
+                                    sg1.SY1 = (YGerade2 / 100) * (-1)
                                 Else
-                                    Dim lol As Single = (2 * R * Sin(Lje / 2))
+                                    Dim Sehne As Single = (2 * R * Sin(Lje / 2))
 
-                                    Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                    Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                    Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                    Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                     sg1.SX = Xr
                                     sg1.SY = Yr * (-1)
 
@@ -207,9 +201,9 @@ Partial Public Class Form1
                                     Dim R2 = GLR2 / Lje2
                                     R2 = R2 + 150
 
-                                    Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                    Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                    Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                    Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                    Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                    Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                     sg1.SX1 = Xr2
                                     sg1.SY1 = Yr2 * (-1)
 
@@ -222,9 +216,9 @@ Partial Public Class Form1
                         'Ist der Punkt ein Gleis oder eine Weiche?
                     Next
                 Else
-                    Dim treffer = ""
+                    Dim Einfahrt = ""
                     Dim count As Integer = 0
-                    zweitesMal = ""
+                    ZielEinfahrt = ""
                     ' Walks from track to track until the remaining distance is used up. Each pass
                     ' handles one track.
                     Do
@@ -236,37 +230,37 @@ Partial Public Class Form1
                                         ' left, it is entered at its start and the walk continues
                                         ' at its Fahrt end. Otherwise it is entered at its end and
                                         ' the walk continues towards Anfang.
-                                        If ITem1.Anfang = Bereich Then
-                                            treffer = "Fahrt"
+                                        If ITem1.Anfang = VorherigesGleis Then
+                                            Einfahrt = "Fahrt"
                                         Else
-                                            treffer = "Gegenfahrt"
+                                            Einfahrt = "Gegenfahrt"
                                         End If
                                         Exit For
                                     End If
 
                                 Next
-                                ' dazu keeps the distance before this track's length is
+                                ' DistanzImGleis keeps the distance before this track's length is
                                 ' subtracted. When the walk stops, that is how far into this track
                                 ' the point lies, counted from the end it was entered through.
-                                dazu = refSignalDistanz
+                                DistanzImGleis = refSignalDistanz
                                 'Stecken des Punktes checken !?
 
-                                If treffer = "Fahrt" Then
+                                If Einfahrt = "Fahrt" Then
                                     Int_NextGleisID = item.Fahrt
                                 Else
                                     Int_NextGleisID = item.Anfang
                                 End If
-                                Bereich = item.GleisID
+                                VorherigesGleis = item.GleisID
                                 refSignalDistanz = refSignalDistanz - item.Laenge
 
 
                                 If refSignalDistanz <= 0 Then
-                                    ' dazu1, dazu2 and zweitesMal hand the final track, the
-                                    ' distance into it and the entry direction to the coordinate
-                                    ' code below.
-                                    dazu1 = dazu
-                                    dazu2 = item.GleisID
-                                    zweitesMal = treffer
+                                    ' ZielDistanz, ZielGleisID and ZielEinfahrt hand the final
+                                    ' track, the distance into it and the entry direction to the
+                                    ' coordinate code below.
+                                    ZielDistanz = DistanzImGleis
+                                    ZielGleisID = item.GleisID
+                                    ZielEinfahrt = Einfahrt
                                     Exit Do
                                 End If
                                 Exit For
@@ -275,46 +269,43 @@ Partial Public Class Form1
                         count = count + 1
                         ' count also grows on passes where no track matches, for example when
                         ' Int_NextGleisID is 0 at an open end. Such a walk runs until the cap.
-                        ' When the cap ends the walk, this pass does not set zweitesMal.
+                        ' When the cap ends the walk, this pass does not set ZielEinfahrt.
                         If count = 100 Then
                             Exit Do
                         End If
                     Loop
 
-                    ' Entered at the start, so dazu1 is measured from the track start and the
+                    ' Entered at the start, so ZielDistanz is measured from the track start and the
                     ' second point lies 280 further on.
-                    If zweitesMal = "Fahrt" Then
+                    If ZielEinfahrt = "Fahrt" Then
                         For Each item In Liste_Gleise
-                            If sg.Key_ID = 7 Then
-                                Dim ee = ""
-                            End If
-                            If item.GleisID = dazu2 And item.GleisSystemID = _SystemID Then
+                            If item.GleisID = ZielGleisID And item.GleisSystemID = _SystemID Then
 
                                 If sg.ParaOderAnti = 0 Then
                                     Dim Xm2 = item.PosX - 150 * item.NorX
                                     Dim Ym2 = item.PosY - 150 * item.NorY
-                                    Dim GLR = dazu1
+                                    Dim GLR = ZielDistanz
                                     Dim Lje As Single = item.Kruemmung * GLR
                                     ' Direction 0 here subtracts the 150 from the radius, where
                                     ' direction 1 adds it. Changing one sign moves the point to
                                     ' the other side of the track.
                                     Dim R = GLR / Lje - 150
                                     If item.Kruemmung = 0 Then
-                                        Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                        Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                        sg1.SX = Xr79 / 100
-                                        sg1.SY = (Yr79 / 100) * (-1)
+                                        Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                        Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                        sg1.SX = XGerade / 100
+                                        sg1.SY = (YGerade / 100) * (-1)
 
                                         Dim GLR2 As Single = 0
                                         GLR2 = GLR + 280
-                                        Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                        Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                        sg1.SX1 = Xr792 / 100
-                                        sg1.SY1 = (Yr792 / 100) * (-1)
+                                        Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                        Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                        sg1.SX1 = XGerade2 / 100
+                                        sg1.SY1 = (YGerade2 / 100) * (-1)
                                     Else
-                                        Dim lol As Single = (2 * R * Sin(Lje / 2))
-                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                        Dim Sehne As Single = (2 * R * Sin(Lje / 2))
+                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                         sg1.SX = Xr
                                         sg1.SY = Yr * (-1)
 
@@ -324,9 +315,9 @@ Partial Public Class Form1
                                         Dim Lje2 As Single = item.Kruemmung * GLR2
                                         Dim R2 = GLR2 / Lje2
                                         R2 = R2 - 150
-                                        Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                        Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                         sg1.SX1 = Xr2
                                         sg1.SY1 = Yr2 * (-1)
                                     End If
@@ -335,26 +326,26 @@ Partial Public Class Form1
                                 If sg.ParaOderAnti = 1 Then
                                     Dim Xm2 = item.PosX - 150 * item.NorX
                                     Dim Ym2 = item.PosY - 150 * item.NorY
-                                    Dim GLR = dazu1
+                                    Dim GLR = ZielDistanz
                                     Dim Lje As Single = item.Kruemmung * GLR
                                     Dim R = GLR / Lje + 150
                                     If item.Kruemmung = 0 Then
 
-                                        Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                        Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                        sg1.SX = Xr79 / 100
-                                        sg1.SY = (Yr79 / 100) * (-1)
+                                        Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                        Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                        sg1.SX = XGerade / 100
+                                        sg1.SY = (YGerade / 100) * (-1)
 
                                         Dim GLR2 As Single
                                         GLR2 = GLR + 280
-                                        Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                        Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                        sg1.SX1 = Xr792 / 100
-                                        sg1.SY1 = (Yr792 / 100) * (-1)
+                                        Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                        Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                        sg1.SX1 = XGerade2 / 100
+                                        sg1.SY1 = (YGerade2 / 100) * (-1)
                                     Else
-                                        Dim lol As Single = (2 * R * Sin(Lje / 2))
-                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                        Dim Sehne As Single = (2 * R * Sin(Lje / 2))
+                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                         sg1.SX = Xr
                                         sg1.SY = Yr * (-1)
 
@@ -365,9 +356,9 @@ Partial Public Class Form1
                                         Dim R2 = GLR2 / Lje2
                                         R2 = R2 + 150
 
-                                        Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                        Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                         sg1.SX1 = Xr2
                                         sg1.SY1 = Yr2 * (-1)
 
@@ -379,38 +370,36 @@ Partial Public Class Form1
                         Next
                     End If
 
-                    If zweitesMal = "Gegenfahrt" Then
-                        If sg.Key_ID = 7 Then
-                            Dim ee = ""
-                        End If
+                    If ZielEinfahrt = "Gegenfahrt" Then
                         For Each item In Liste_Gleise
-                            If item.GleisID = dazu2 And item.GleisSystemID = _SystemID Then
+                            If item.GleisID = ZielGleisID And item.GleisSystemID = _SystemID Then
                                 'Stecken des Punktes checken !?
                                 If sg.ParaOderAnti = 0 Then
                                     Dim Xm2 = item.PosX + 150 * item.NorX
                                     Dim Ym2 = item.PosY + 150 * item.NorY
                                     ' Entered at the end, so the position from the track start is
-                                    ' Laenge - dazu1. For example, Laenge 800 and dazu1 300 give
-                                    ' 500. The second point lies 280 back towards the start.
-                                    Dim GLR As Single = item.Laenge - dazu1
+                                    ' Laenge - ZielDistanz. For example, Laenge 800 and ZielDistanz
+                                    ' 300 give 500. The second point lies 280 back towards the
+                                    ' start.
+                                    Dim GLR As Single = item.Laenge - ZielDistanz
                                     Dim Lje As Single = item.Kruemmung * GLR
                                     Dim R = GLR / Lje - 150
                                     If item.Kruemmung = 0 Then
-                                        Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                        Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                        sg1.SX = Xr79 / 100
-                                        sg1.SY = (Yr79 / 100) * (-1)
+                                        Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                        Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                        sg1.SX = XGerade / 100
+                                        sg1.SY = (YGerade / 100) * (-1)
 
                                         Dim GLR2 As Single
                                         GLR2 = GLR - 280
-                                        Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                        Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                        sg1.SX1 = Xr792 / 100
-                                        sg1.SY1 = (Yr792 / 100) * (-1)
+                                        Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                        Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                        sg1.SX1 = XGerade2 / 100
+                                        sg1.SY1 = (YGerade2 / 100) * (-1)
                                     Else
-                                        Dim lol As Single = (2 * R * Sin(Lje / 2))
-                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                        Dim Sehne As Single = (2 * R * Sin(Lje / 2))
+                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                         sg1.SX = Xr
                                         sg1.SY = Yr * (-1)
 
@@ -421,9 +410,9 @@ Partial Public Class Form1
                                         Dim R2 = GLR2 / Lje2
                                         R2 = R2 - 150
 
-                                        Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                        Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                         sg1.SX1 = Xr2
                                         sg1.SY1 = Yr2 * (-1)
                                     End If
@@ -432,26 +421,26 @@ Partial Public Class Form1
                                 If sg.ParaOderAnti = 1 Then
                                     Dim Xm2 = item.PosX + 150 * item.NorX
                                     Dim Ym2 = item.PosY + 150 * item.NorY
-                                    Dim GLR As Single = item.Laenge - dazu1
+                                    Dim GLR As Single = item.Laenge - ZielDistanz
                                     Dim Lje As Single = item.Kruemmung * GLR
                                     Dim R = GLR / Lje + 150
 
                                     If item.Kruemmung = 0 Then
-                                        Dim Xr79 As Single = (item.DirX * GLR + Xm2)
-                                        Dim Yr79 As Single = (item.DirY * GLR + Ym2)
-                                        sg1.SX = Xr79 / 100
-                                        sg1.SY = (Yr79 / 100) * (-1)
+                                        Dim XGerade As Single = (item.DirX * GLR + Xm2)
+                                        Dim YGerade As Single = (item.DirY * GLR + Ym2)
+                                        sg1.SX = XGerade / 100
+                                        sg1.SY = (YGerade / 100) * (-1)
 
                                         Dim GLR2 As Single
                                         GLR2 = GLR - 280
-                                        Dim Xr792 As Single = (item.DirX * GLR2 + Xm2)
-                                        Dim Yr792 As Single = (item.DirY * GLR2 + Ym2)
-                                        sg1.SX1 = Xr792 / 100
-                                        sg1.SY1 = (Yr792 / 100) * (-1)
+                                        Dim XGerade2 As Single = (item.DirX * GLR2 + Xm2)
+                                        Dim YGerade2 As Single = (item.DirY * GLR2 + Ym2)
+                                        sg1.SX1 = XGerade2 / 100
+                                        sg1.SY1 = (YGerade2 / 100) * (-1)
                                     Else
-                                        Dim lol As Single = (2 * R * Sin(Lje / 2))
-                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * lol + Xm2) / 100
-                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * lol + Ym2) / 100
+                                        Dim Sehne As Single = (2 * R * Sin(Lje / 2))
+                                        Dim Xr As Single = ((item.DirX * Cos(Lje / 2) - item.DirY * Sin(Lje / 2)) * Sehne + Xm2) / 100
+                                        Dim Yr As Single = ((item.DirY * Cos(Lje / 2) + item.DirX * Sin(Lje / 2)) * Sehne + Ym2) / 100
                                         sg1.SX = Xr
                                         sg1.SY = Yr * (-1)
 
@@ -462,9 +451,9 @@ Partial Public Class Form1
                                         Dim R2 = GLR2 / Lje2
                                         R2 = R2 + 150
 
-                                        Dim lol2 As Single = (2 * R2 * Sin(Lje2 / 2))
-                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * lol2 + Xm2) / 100
-                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * lol2 + Ym2) / 100
+                                        Dim Sehne2 As Single = (2 * R2 * Sin(Lje2 / 2))
+                                        Dim Xr2 As Single = ((item.DirX * Cos(Lje2 / 2) - item.DirY * Sin(Lje2 / 2)) * Sehne2 + Xm2) / 100
+                                        Dim Yr2 As Single = ((item.DirY * Cos(Lje2 / 2) + item.DirX * Sin(Lje2 / 2)) * Sehne2 + Ym2) / 100
                                         sg1.SX1 = Xr2
                                         sg1.SY1 = Yr2 * (-1)
                                     End If

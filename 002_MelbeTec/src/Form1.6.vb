@@ -1,6 +1,3 @@
-Imports Builder.ModBuilder
-Imports MyCls.Language
-Imports MyCls.windows
 Imports System.Runtime.InteropServices
 Imports System.IO.Ports
 Imports Tracks.Tracks
@@ -23,7 +20,7 @@ Partial Public Class Form1
     ''' share the ID, the last one wins.
     ''' </summary>
     Function SwitchSetZuordnen(ByVal _IconID As Integer, _Verdreht As Boolean, ByVal _ID As Integer, ByVal _G1 As Integer, ByVal _G2 As Integer, ByVal _G3 As Integer, ByVal _G4 As Integer) As List(Of String)
-        Dim functionReturnValue As New List(Of String)
+        Dim Ergebnis As New List(Of String)
         ' Four slots are needed because icons 24 and 25 fill all four. Two-way icons use slots 0
         ' and 1, and icons 22 and 23 use slots 0 to 2.
         Dim _W As New List(Of String)
@@ -170,13 +167,13 @@ Partial Public Class Form1
                 End If
 
                 ' The same list instance is returned, not a copy.
-                functionReturnValue = _W
+                Ergebnis = _W
 
             End If
 
         Next
 
-        Return functionReturnValue
+        Return Ergebnis
 
     End Function
 

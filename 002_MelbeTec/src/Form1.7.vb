@@ -47,9 +47,9 @@ Partial Public Class Form1
             ' The buffer is reused for every key, so each read must be cut to the returned length.
             ' Otherwise, characters left from a longer earlier value would remain. Values longer
             ' than 1024 characters come back truncated.
-            Dim text As String = New String(" "c, 1024)
-            Dim text2 As Integer = GetPrivateProfileString("TELLAVEL", "Size", Nothing, text, text.Length, AnlagenNameInklPfad)
-            Dim ZeilenText As String = Strings.Left(text, text2)
+            Dim Puffer As String = New String(" "c, 1024)
+            Dim PufferLaenge As Integer = GetPrivateProfileString("TELLAVEL", "Size", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+            Dim ZeilenText As String = Strings.Left(Puffer, PufferLaenge)
             Dim TextZeile() As String = Split(ZeilenText, ",")
 
             ' "Size" is stored as columns,rows. A missing key splits to a single empty element, so
@@ -57,9 +57,9 @@ Partial Public Class Form1
             Dim AnzahlSpaltenDatei As Integer = TextZeile(0)
             Dim AnzahlZeilenDatei As Integer = TextZeile(1)
 
-            Dim Text27 As String = New String(" "c, 1024)
-            Dim Text3 As Integer = GetPrivateProfileString("TELLAVEL", "Layer", Nothing, Text27, Text27.Length, AnlagenNameInklPfad)
-            Dim Zeile As String = Strings.Left(Text27, Text3)
+            Dim PufferLayer As String = New String(" "c, 1024)
+            Dim LayerLaenge As Integer = GetPrivateProfileString("TELLAVEL", "Layer", Nothing, PufferLayer, PufferLayer.Length, AnlagenNameInklPfad)
+            Dim Zeile As String = Strings.Left(PufferLayer, LayerLaenge)
             LayerWas = Zeile
 
             ' The text indices are not in layer order: 2 uses 137 and 3 uses 136. Any value
@@ -74,15 +74,6 @@ Partial Public Class Form1
             For i As Integer = 0 To Panel2.Controls.Count - 1
                 Panel2.Controls(0).Dispose()
             Next
-
-            Dim EOF_Was As Boolean = False
-
-            Dim R_Eker As Boolean = False
-            Dim R_Kollision As Boolean = False
-            Dim R_Baustelle As Boolean = False
-            Dim R_Streckensperrung As Boolean = False
-
-            Dim Zeilen_Was As String
 
             AnzahlZeilen = 0
             AnzahlSpalten = 0
@@ -99,61 +90,56 @@ Partial Public Class Form1
                     ' = 0 give "3,1".
                     Dim TextKachel As String = CStr(Spalten + 1) + "," + CStr(Zeilen + 1)
 
-                    text2 = GetPrivateProfileString(TextKachel, "Icons", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    ZeilenText = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "Icons", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    ZeilenText = Strings.Left(Puffer, PufferLaenge)
                     Dim zerlegt() As String = Split(ZeilenText, ",")
-
-                    '--- Stop ----
-                    If Zeilen = 2 And Spalten = 4 Then
-                        Zeilen_Was = ""
-                    End If
 
                     Dim Block_A As String = "0"
                     Dim Block_B As String = "0"
                     Dim Block_C As String = "0"
                     Dim Block_D As String = "0"
 
-                    text2 = GetPrivateProfileString(TextKachel, "TracksA", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    Block_A = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "TracksA", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    Block_A = Strings.Left(Puffer, PufferLaenge)
 
-                    text2 = GetPrivateProfileString(TextKachel, "TracksB", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    Block_B = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "TracksB", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    Block_B = Strings.Left(Puffer, PufferLaenge)
 
-                    text2 = GetPrivateProfileString(TextKachel, "TracksC", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    Block_C = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "TracksC", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    Block_C = Strings.Left(Puffer, PufferLaenge)
 
-                    text2 = GetPrivateProfileString(TextKachel, "TracksD", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    Block_D = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "TracksD", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    Block_D = Strings.Left(Puffer, PufferLaenge)
 
-                    text2 = GetPrivateProfileString(TextKachel, "Signals", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    ZeilenText = Strings.Left(text, text2)
-                    Dim zerlegt7() As String = Split(ZeilenText, ",")
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "Signals", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    ZeilenText = Strings.Left(Puffer, PufferLaenge)
+                    Dim zerlegtSignale() As String = Split(ZeilenText, ",")
 
                     Dim IDforSwitch As String = ""
-                    text2 = GetPrivateProfileString(TextKachel, "Switch", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    IDforSwitch = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "Switch", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    IDforSwitch = Strings.Left(Puffer, PufferLaenge)
 
                     ' A tile without a Switch key gets switch ID 0.
                     Dim weiche As Integer = 0 '---nicht benötigte ID's mit "0" auffüllen..
                     If IDforSwitch = "" Then weiche = 0 Else weiche = CInt(IDforSwitch)
 
-                    text2 = GetPrivateProfileString(TextKachel, "SwitchSet", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    ZeilenText = Strings.Left(text, text2)
-                    Dim zerlegt18() As String = Split(ZeilenText, ",")
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "SwitchSet", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    ZeilenText = Strings.Left(Puffer, PufferLaenge)
+                    Dim zerlegtSwitchSet() As String = Split(ZeilenText, ",")
 
 
-                    text2 = GetPrivateProfileString(TextKachel, "Camera", Nothing, text, text.Length, AnlagenNameInklPfad)
-                    ZeilenText = Strings.Left(text, text2)
+                    PufferLaenge = GetPrivateProfileString(TextKachel, "Camera", Nothing, Puffer, Puffer.Length, AnlagenNameInklPfad)
+                    ZeilenText = Strings.Left(Puffer, PufferLaenge)
 
                     Dim Kameraname As String = ZeilenText
 
-                    Dim ButonKachel As New Panel
+                    Dim NeueKachel As New Panel
 
-                    With ButonKachel
+                    With NeueKachel
                         'Eigenschaften speichern .....
-                        ButonKachel.Tag = New Daten_Tag
-                        ButonKachel.Tag.position_X = Spalten + 1
-                        ButonKachel.Tag.position_Y = Zeilen + 1
+                        NeueKachel.Tag = New Daten_Tag
+                        NeueKachel.Tag.position_X = Spalten + 1
+                        NeueKachel.Tag.position_Y = Zeilen + 1
                         .Name = "Kachel"
                         .BackColor = System.Drawing.Color.Silver
 
@@ -166,33 +152,33 @@ Partial Public Class Form1
                         ' above clears on the next open.
                         .Parent = Panel2
 
-                        AddHandler ButonKachel.MouseUp, AddressOf AKTION_BUTTON_MOUESEUP
-                        AddHandler ButonKachel.MouseDown, AddressOf AKTION_BUTTON1_MOUESEDOWN
+                        AddHandler NeueKachel.MouseUp, AddressOf AKTION_BUTTON_MOUSEUP
+                        AddHandler NeueKachel.MouseDown, AddressOf AKTION_BUTTON_MOUSEDOWN
 
                         ' Default look. Tiles whose Icons entry does not have exactly four parts
                         ' keep it and get no tag data beyond position and colour.
                         .BackgroundImage = bt_Farbspender.BackgroundImage
                         .BackgroundImageLayout = ImageLayout.Stretch
-                        ButonKachel.Tag.FarbeHintergrund = System.Drawing.Color.Silver
+                        NeueKachel.Tag.FarbeHintergrund = System.Drawing.Color.Silver
 
                         If zerlegt.Count = 4 Then
                             ' This branch stores the first icon value in Icon_5 rather than
                             ' Icon_1, and sets no track or signal data.
                             If zerlegt(0) = 36 Then  '---- Lücke ----
 
-                                ButonKachel.Tag.Icon_1 = 0
-                                ButonKachel.Tag.Icon_2 = zerlegt(1)
-                                ButonKachel.Tag.Icon_3 = zerlegt(2)
-                                ButonKachel.Tag.Icon_4 = zerlegt(3)
-                                ButonKachel.Tag.Icon_5 = zerlegt(0)
-                                ButonKachel.Tag.kameraName = Kameraname
-                                ButonKachel.Tag.fertigbearbeitet = True
+                                NeueKachel.Tag.Icon_1 = 0
+                                NeueKachel.Tag.Icon_2 = zerlegt(1)
+                                NeueKachel.Tag.Icon_3 = zerlegt(2)
+                                NeueKachel.Tag.Icon_4 = zerlegt(3)
+                                NeueKachel.Tag.Icon_5 = zerlegt(0)
+                                NeueKachel.Tag.kameraName = Kameraname
+                                NeueKachel.Tag.fertigbearbeitet = True
 
                                 For Each TEMP In ListeBilder
                                     If zerlegt(0) = TEMP.IconID Then
-                                        ButonKachel.Tag.IMG_5 = TEMP.Bild
+                                        NeueKachel.Tag.IMG_5 = TEMP.Bild
                                         '--- IMG_5 ausfüllen - Luecke ----
-                                        ButonKachel.BackgroundImage = TEMP.Bild
+                                        NeueKachel.BackgroundImage = TEMP.Bild
                                         Exit For
                                     End If
                                 Next
@@ -202,28 +188,28 @@ Partial Public Class Form1
                                 ' The second icon value 37, 38, 39 or 44 maps to image ID 1000,
                                 ' 1001, 1002 or 1003, which is stored as Icon_5. The Signals entry
                                 ' must have at least three parts here.
-                                ButonKachel.Tag.Icon_1 = 0
-                                ButonKachel.Tag.Icon_2 = 0
-                                ButonKachel.Tag.Icon_3 = 0
-                                ButonKachel.Tag.Icon_4 = 0
+                                NeueKachel.Tag.Icon_1 = 0
+                                NeueKachel.Tag.Icon_2 = 0
+                                NeueKachel.Tag.Icon_3 = 0
+                                NeueKachel.Tag.Icon_4 = 0
 
-                                Dim GleisadschlussID As String = ""
-                                If zerlegt(1) = 37 Then GleisadschlussID = CStr(1000)
-                                If zerlegt(1) = 38 Then GleisadschlussID = CStr(1001)
-                                If zerlegt(1) = 39 Then GleisadschlussID = CStr(1002)
-                                If zerlegt(1) = 44 Then GleisadschlussID = CStr(1003)
+                                Dim GleisabschlussID As String = ""
+                                If zerlegt(1) = 37 Then GleisabschlussID = CStr(1000)
+                                If zerlegt(1) = 38 Then GleisabschlussID = CStr(1001)
+                                If zerlegt(1) = 39 Then GleisabschlussID = CStr(1002)
+                                If zerlegt(1) = 44 Then GleisabschlussID = CStr(1003)
 
-                                ButonKachel.Tag.Icon_5 = GleisadschlussID
-                                ButonKachel.Tag.fertigbearbeitet = True
-                                ButonKachel.Tag.ID_2 = zerlegt7(0)
-                                ButonKachel.Tag.ID_3 = zerlegt7(1)
-                                ButonKachel.Tag.ID_4 = zerlegt7(2)
+                                NeueKachel.Tag.Icon_5 = GleisabschlussID
+                                NeueKachel.Tag.fertigbearbeitet = True
+                                NeueKachel.Tag.ID_2 = zerlegtSignale(0)
+                                NeueKachel.Tag.ID_3 = zerlegtSignale(1)
+                                NeueKachel.Tag.ID_4 = zerlegtSignale(2)
 
                                 For Each TEMP In ListeBilder
-                                    If GleisadschlussID = TEMP.IconID Then
+                                    If GleisabschlussID = TEMP.IconID Then
                                         '--- IMG_5 ausfüllen - Gleisabschluss ----
-                                        ButonKachel.Tag.IMG_5 = TEMP.Bild
-                                        ButonKachel.BackgroundImage = TEMP.Bild
+                                        NeueKachel.Tag.IMG_5 = TEMP.Bild
+                                        NeueKachel.BackgroundImage = TEMP.Bild
                                         Exit For
                                     End If
                                 Next
@@ -234,39 +220,39 @@ Partial Public Class Form1
                                 ' 0. Otherwise it keeps whatever Daten_Tag starts with.
                                 If zerlegt(0) > 0 Then
                                     If Block_A = 0 Then
-                                        ButonKachel.Tag.fertigbearbeitet = False
+                                        NeueKachel.Tag.fertigbearbeitet = False
                                     Else
-                                        ButonKachel.Tag.fertigbearbeitet = True
+                                        NeueKachel.Tag.fertigbearbeitet = True
                                     End If
                                 End If
-                                ButonKachel.Tag.Icon_1 = zerlegt(0)
-                                ButonKachel.Tag.Icon_2 = zerlegt(1)
-                                ButonKachel.Tag.Icon_3 = zerlegt(2)
-                                ButonKachel.Tag.Icon_4 = zerlegt(3)
+                                NeueKachel.Tag.Icon_1 = zerlegt(0)
+                                NeueKachel.Tag.Icon_2 = zerlegt(1)
+                                NeueKachel.Tag.Icon_3 = zerlegt(2)
+                                NeueKachel.Tag.Icon_4 = zerlegt(3)
 
-                                ButonKachel.Tag.Track_A = Block_A
-                                ButonKachel.Tag.Track_B = Block_B
-                                ButonKachel.Tag.Track_C = Block_C
-                                ButonKachel.Tag.Track_D = Block_D
-                                ButonKachel.Tag.ID_2 = zerlegt7(0)
-                                ButonKachel.Tag.ID_3 = zerlegt7(1)
-                                ButonKachel.Tag.ID_4 = zerlegt7(2)
+                                NeueKachel.Tag.Track_A = Block_A
+                                NeueKachel.Tag.Track_B = Block_B
+                                NeueKachel.Tag.Track_C = Block_C
+                                NeueKachel.Tag.Track_D = Block_D
+                                NeueKachel.Tag.ID_2 = zerlegtSignale(0)
+                                NeueKachel.Tag.ID_3 = zerlegtSignale(1)
+                                NeueKachel.Tag.ID_4 = zerlegtSignale(2)
 
-                                ButonKachel.Tag.switch = weiche
+                                NeueKachel.Tag.switch = weiche
                                 ' At most the first four SwitchSet parts are used. Fewer parts
                                 ' leave the remaining switchSet fields as they were.
-                                For SetNr As Integer = 0 To zerlegt18.Count - 1
-                                    If SetNr = 0 Then ButonKachel.Tag.switchSet_A = zerlegt18(SetNr)
-                                    If SetNr = 1 Then ButonKachel.Tag.switchSet_B = zerlegt18(SetNr)
-                                    If SetNr = 2 Then ButonKachel.Tag.switchSet_C = zerlegt18(SetNr)
-                                    If SetNr = 3 Then ButonKachel.Tag.switchSet_D = zerlegt18(SetNr)
+                                For SetNr As Integer = 0 To zerlegtSwitchSet.Count - 1
+                                    If SetNr = 0 Then NeueKachel.Tag.switchSet_A = zerlegtSwitchSet(SetNr)
+                                    If SetNr = 1 Then NeueKachel.Tag.switchSet_B = zerlegtSwitchSet(SetNr)
+                                    If SetNr = 2 Then NeueKachel.Tag.switchSet_C = zerlegtSwitchSet(SetNr)
+                                    If SetNr = 3 Then NeueKachel.Tag.switchSet_D = zerlegtSwitchSet(SetNr)
                                 Next
 
                                 '--- IMG_1 ausfüllen - normale Gleise ----
                                 For Each TEMP In ListeBilder
                                     If zerlegt(0) = TEMP.IconID Then
-                                        ButonKachel.Tag.IMG_1 = TEMP.Bild '--- IMG_1 ausfüllen - normale Gleise
-                                        ButonKachel.BackgroundImage = TEMP.Bild
+                                        NeueKachel.Tag.IMG_1 = TEMP.Bild '--- IMG_1 ausfüllen - normale Gleise
+                                        NeueKachel.BackgroundImage = TEMP.Bild
                                         Exit For
                                     End If
                                 Next
@@ -279,7 +265,7 @@ Partial Public Class Form1
                                         ' in the third slot. The suffixes _10, _20 and _30 select
                                         ' the image for slots 2, 3 and 4.
                                         If Mid(TEMP.Name, 2, 2) = zerlegt(1) And TEMP.Name.EndsWith("_10") Then
-                                            ButonKachel.Tag.IMG_2 = TEMP.Bild
+                                            NeueKachel.Tag.IMG_2 = TEMP.Bild
                                             '--- IMG_2 ausfüllen - Signale
                                             Exit For
                                         End If
@@ -289,7 +275,7 @@ Partial Public Class Form1
                                 If zerlegt(2) <> 0 Then
                                     For Each TEMP In ListeBilderSignale
                                         If Mid(TEMP.Name, 2, 2) = zerlegt(2) And TEMP.Name.EndsWith("_20") Then
-                                            ButonKachel.Tag.IMG_3 = TEMP.Bild
+                                            NeueKachel.Tag.IMG_3 = TEMP.Bild
                                             '--- IMG_3 ausfüllen - Signale
                                             Exit For
                                         End If
@@ -299,7 +285,7 @@ Partial Public Class Form1
                                 If zerlegt(3) <> 0 Then
                                     For Each TEMP In ListeBilderSignale
                                         If Mid(TEMP.Name, 2, 2) = zerlegt(3) And TEMP.Name.EndsWith("_30") Then
-                                            ButonKachel.Tag.IMG_4 = TEMP.Bild
+                                            NeueKachel.Tag.IMG_4 = TEMP.Bild
                                             '--- IMG_4 ausfüllen - Signale
                                             Exit For
                                         End If
@@ -309,16 +295,16 @@ Partial Public Class Form1
                             End If
 
                             'Kachel ummalen....
-                            Dim TrackA As Boolean = Komplett_Zugeordnet(ButonKachel.Tag, True, 0)
-                            Dim TrackB As Boolean = Komplett_Zugeordnet(ButonKachel.Tag, False, 1)
-                            Dim TrackC As Boolean = Komplett_Zugeordnet(ButonKachel.Tag, False, 2)
-                            Dim TrackD As Boolean = Komplett_Zugeordnet(ButonKachel.Tag, False, 3)
-                            Dim TrackE As Boolean = Komplett_Zugeordnet(ButonKachel.Tag, False, 4)
+                            Dim TrackA As Boolean = Komplett_Zugeordnet(NeueKachel.Tag, True, 0)
+                            Dim TrackB As Boolean = Komplett_Zugeordnet(NeueKachel.Tag, False, 1)
+                            Dim TrackC As Boolean = Komplett_Zugeordnet(NeueKachel.Tag, False, 2)
+                            Dim TrackD As Boolean = Komplett_Zugeordnet(NeueKachel.Tag, False, 3)
+                            Dim TrackE As Boolean = Komplett_Zugeordnet(NeueKachel.Tag, False, 4)
 
                             If TrackA Or TrackB Or TrackC Or TrackD Or TrackE Then
-                                ButonKachel.Tag.FarbeHintergrund = System.Drawing.Color.Silver
+                                NeueKachel.Tag.FarbeHintergrund = System.Drawing.Color.Silver
                             Else
-                                ButonKachel.Tag.FarbeHintergrund = System.Drawing.Color.LightPink
+                                NeueKachel.Tag.FarbeHintergrund = System.Drawing.Color.LightPink
                             End If
 
                             ' Layers are drawn in order 1 to 5 onto a 100x100 copy of the
@@ -328,11 +314,11 @@ Partial Public Class Form1
                             Dim bmp As New Bitmap(My.Resources._99_0, 100, 100)
                             Dim g As Graphics = Graphics.FromImage(bmp)
 
-                            Dim img1 As Bitmap = ButonKachel.Tag.img_1
-                            Dim img2 As Bitmap = ButonKachel.Tag.img_2
-                            Dim img3 As Bitmap = ButonKachel.Tag.img_3
-                            Dim img4 As Bitmap = ButonKachel.Tag.img_4
-                            Dim img5 As Bitmap = ButonKachel.Tag.img_5
+                            Dim img1 As Bitmap = NeueKachel.Tag.img_1
+                            Dim img2 As Bitmap = NeueKachel.Tag.img_2
+                            Dim img3 As Bitmap = NeueKachel.Tag.img_3
+                            Dim img4 As Bitmap = NeueKachel.Tag.img_4
+                            Dim img5 As Bitmap = NeueKachel.Tag.img_5
 
                             Try
                                 g.DrawImage(img1, 0, 0)
@@ -369,8 +355,8 @@ Partial Public Class Form1
                             ' shows through the composed image.
                             bmp.MakeTransparent(Color.Silver)
 
-                            ButonKachel.BackgroundImage = bmp
-                            ButonKachel.BackgroundImageLayout = ImageLayout.Stretch
+                            NeueKachel.BackgroundImage = bmp
+                            NeueKachel.BackgroundImageLayout = ImageLayout.Stretch
 
                         End If
 

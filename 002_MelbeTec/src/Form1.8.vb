@@ -26,9 +26,6 @@ Partial Public Class Form1
                         ' skipped, so it is never shifted twice.
                         If ptrObject.tag.position_x = spalte2 And ptrObject.tag.position_Y = seite2 And ptrObject.tag.veraendert = False Then
 
-                            Dim PosX As Integer = ptrObject.tag.position_X
-                            Dim PosY As Integer = ptrObject.tag.position_Y
-
                             ' One cell width to the right, e.g. GroesseX 20 and ZoomStufe 2:
                             ' column 3 moves from x 80 to x 120.
                             Dim NeueX As Integer = spalte2 * (GroesseX * ZoomStufe)
@@ -36,14 +33,11 @@ Partial Public Class Form1
 
                             ptrObject.Location = New Point(NeueX, NeueY)
 
-                            Dim Ptr As New Daten_Tag
-                            Ptr = TAG_Wechseln(ptrObject.tag, True, True, False)
+                            Dim Ptr As Daten_Tag = TAG_Wechseln(ptrObject.tag, True, True, False)
 
                             ptrObject.tag = Nothing
                             ptrObject.tag = Ptr
                             ptrObject.tag.veraendert = True
-                            PosX = ptrObject.tag.position_X
-                            PosY = ptrObject.tag.position_Y
                             ' Only the first matching tile at each position is moved.
                             Exit For
 
@@ -66,7 +60,6 @@ Partial Public Class Form1
                 If i = AktuellePositionX + 1 Then
 
                     Dim neuerPanel As New Panel
-                    Dim zelle = neuerPanel
 
 
                     ' Tag has to be set before any Tag member is used below.
@@ -85,15 +78,11 @@ Partial Public Class Form1
                     ' position find it.
                     neuerPanel.Parent = Panel2
                     ' New tiles get the same mouse handlers as existing ones.
-                    AddHandler neuerPanel.MouseUp, AddressOf AKTION_BUTTON_MOUESEUP
-                    AddHandler neuerPanel.MouseDown, AddressOf AKTION_BUTTON1_MOUESEDOWN
+                    AddHandler neuerPanel.MouseUp, AddressOf AKTION_BUTTON_MOUSEUP
+                    AddHandler neuerPanel.MouseDown, AddressOf AKTION_BUTTON_MOUSEDOWN
                     neuerPanel.BackgroundImage = bt_Farbspender.BackgroundImage
                     neuerPanel.BackgroundImageLayout = ImageLayout.Stretch
                     neuerPanel.Tag.FarbeHintergrund = Color.Silver
-
-
-                    zelle = Nothing
-
 
                 End If
 
@@ -122,17 +111,13 @@ Partial Public Class Form1
                     For Each ptrObject In Panel2.Controls
                         If ptrObject.tag.position_y = seite2 And ptrObject.tag.position_X = spalte2 And ptrObject.tag.veraendert = False Then
 
-                            Dim PosX As Integer = ptrObject.tag.position_X
-                            Dim PosY As Integer = ptrObject.tag.position_Y
-
                             Dim NeueX As Integer = spalte * (GroesseX * ZoomStufe)
                             ' One cell height down; the x position stays unchanged.
                             Dim NeueY As Integer = seite2 * (GroesseY * ZoomStufe)
 
                             ptrObject.Location = New Point(NeueX, NeueY)
 
-                            Dim Ptr As New Daten_Tag
-                            Ptr = TAG_Wechseln(ptrObject.tag, False, True, False)
+                            Dim Ptr As Daten_Tag = TAG_Wechseln(ptrObject.tag, False, True, False)
 
                             ptrObject.tag = Nothing
                             ptrObject.tag = Ptr
@@ -154,7 +139,6 @@ Partial Public Class Form1
 
                 If j = AktuellePositionY + 1 Then
                     Dim neuerPanel As New Panel
-                    Dim zelle = neuerPanel
 
 
                     neuerPanel.Tag = New Daten_Tag()
@@ -167,15 +151,11 @@ Partial Public Class Form1
                     neuerPanel.Location = New Point((i - 1) * (GroesseX * ZoomStufe), (j - 1) * (GroesseY * ZoomStufe))
                     neuerPanel.Size = New Point(GrBerechnen(GroesseX, ZoomStufe), GrBerechnen(GroesseY, ZoomStufe))
                     neuerPanel.Parent = Panel2
-                    AddHandler neuerPanel.MouseUp, AddressOf AKTION_BUTTON_MOUESEUP
-                    AddHandler neuerPanel.MouseDown, AddressOf AKTION_BUTTON1_MOUESEDOWN
+                    AddHandler neuerPanel.MouseUp, AddressOf AKTION_BUTTON_MOUSEUP
+                    AddHandler neuerPanel.MouseDown, AddressOf AKTION_BUTTON_MOUSEDOWN
                     neuerPanel.BackgroundImage = bt_Farbspender.BackgroundImage
                     neuerPanel.BackgroundImageLayout = ImageLayout.Stretch
                     neuerPanel.Tag.FarbeHintergrund = Color.Silver
-
-
-                    zelle = Nothing
-
 
                 End If
 
@@ -231,9 +211,7 @@ Partial Public Class Form1
                         ptrneu = Panel2.Controls(i)
 
                         If ptrneu.tag.position_x = i2 And ptrneu.tag.position_y = i1 And ptrneu.backcolor = Color.Red Then
-                            Dim ptr As New Object
-                            ptr = ptrneu
-                            ListezuLoeschen.Add(ptr)
+                            ListezuLoeschen.Add(ptrneu)
                             Exit For
 
                         End If

@@ -23,12 +23,8 @@ Partial Public Class Form1
 
         Dim o_Ctrl As Object
         Dim X As Integer
-        Dim o_Format As Object
-        Dim i_Alt_x As Integer
-        Dim i_Alt_y As Integer
         Dim i_Neu_X As Integer
         Dim i_Neu_y As Integer
-        Dim Punk As Point
 
         ' Both tool windows are hidden during the prompt and shown again on every exit path,
         ' including the early one below.
@@ -70,10 +66,7 @@ Partial Public Class Form1
             For Each o_Ctrl In Panel2.Controls              'Koordinaten in den Daten aktualisieren
                 ' The veraendert flag, set below, ensures each control is moved at most once.
                 If o_Ctrl.tag.position_Y > AktuellePositionY And o_Ctrl.tag.veraendert = False And o_Ctrl.tag.zuloeschen = False Then
-                    i_Alt_x = o_Ctrl.tag.position_X
-                    i_Alt_y = o_Ctrl.tag.position_Y
-                    Dim Element_neu As New Daten_Tag
-                    Element_neu = TAG_Wechseln(o_Ctrl.tag, False, False, False)
+                    Dim Element_neu As Daten_Tag = TAG_Wechseln(o_Ctrl.tag, False, False, False)
                     o_Ctrl.tag = Nothing
                     o_Ctrl.tag = Element_neu
                     ' Positions are 1-based, e.g. Position_Y 4 with GroesseY 20 and ZoomStufe 2
@@ -85,9 +78,6 @@ Partial Public Class Form1
                     o_Ctrl.Size = New Point(GrBerechnen(GroesseX, ZoomStufe), GrBerechnen(GroesseY, ZoomStufe))
                     o_Ctrl.tag.veraendert = True
                     o_Ctrl.tag.zuloeschen = False
-
-                    i_Alt_x = o_Ctrl.tag.position_X
-                    i_Alt_y = o_Ctrl.tag.position_Y
                 End If
             Next
 

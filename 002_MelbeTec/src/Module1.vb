@@ -468,7 +468,6 @@ Module Module1
         _LayerZuordnung = _Layer
 
         Dim _Info As Bitmap = Nothing
-        Dim _Info_son As Bitmap = Nothing
 
         If _Was = 1 Then _Info = frm_Info.E1_0.BackgroundImage
         If _Was = 2 Then _Info = frm_Info.E2_0.BackgroundImage
@@ -476,9 +475,9 @@ Module Module1
         If _Was = 4 Then _Info = frm_Info.E4_0.BackgroundImage
         If _Was = 5 Then _Info = frm_Info.E5_0.BackgroundImage
 
-        ' _Info_son is never assigned here, so this exits only when _Was is outside 1 to 5 or the
-        ' chosen picture is empty. Nothing is hidden or changed in that case.
-        If _Info Is Nothing And _Info_son Is Nothing = True Then
+        ' This exits only when _Was is outside 1 to 5 or the chosen picture is empty. Nothing is
+        ' hidden or changed in that case.
+        If _Info Is Nothing Then
             Exit Sub
         End If
 
@@ -523,9 +522,6 @@ Module Module1
                         _x.tag.Track_B = ListeTracks(1)
                         _x.tag.Track_C = ListeTracks(2)
                         _x.tag.Track_D = ListeTracks(3)
-
-
-                        Dim _Item As String = _x.tag.icon_1
 
                         ' The tracks are first copied in dialog order. Switch.ini then remaps them
                         ' per icon: entry k names which dialog track (1 to 4) goes into connection

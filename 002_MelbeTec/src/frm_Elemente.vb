@@ -1,5 +1,3 @@
-Imports MyFunc.Class_Winsock_API
-Imports MyFunc.Class_Dateifunktionen
 Imports Tracks.Tracks
 Imports Builder
 
@@ -93,7 +91,7 @@ Public Class frm_Elemente
         Me.Top = 100
         Dim iy As Integer
         Dim ix As Integer
-        Dim X1, Y1, X2, Y2, Pos_X, Pos_Y As Integer
+        Dim X1, Y1, Pos_X, Pos_Y As Integer
         ' The tile pitch is 70 px, because X1 = 1 leaves ix and iy unscaled. Gruppe 2, Position 1
         ' gives the location (73, 143) and a size of 67 x 67, which leaves a 3 px gap between
         ' tiles.
@@ -101,16 +99,14 @@ Public Class frm_Elemente
         ix = 70 'Breite jeder Kachel
         X1 = 1 'Startposition der Kachel
         Y1 = 5 * iy
-        X2 = 0
-        Y2 = 0
         Pos_X = 0
         Pos_Y = 0
         ' Each entry's Layer decides its tab. An entry with a Layer outside 1 to 4 gets a panel
         ' that is never attached to any tab.
         For Each x In ListeBilder
-            Dim Button As New Panel
+            Dim NeueKachel As New Panel
             If x.Layer = 1 Then
-                With Button
+                With NeueKachel
                     ' AKTION_BUTTON finds tiles by this name, so every tile must keep it.
                     .Name = "Kachel"
                     .BackColor = Color.LightGray
@@ -129,12 +125,12 @@ Public Class frm_Elemente
                     x.Bild.MakeTransparent(Color.Silver)
                     .BackgroundImage = x.Bild
                     .BackgroundImageLayout = ImageLayout.Stretch
-                    ToolTip1.SetToolTip(Button, x.ToolTip)
+                    ToolTip1.SetToolTip(NeueKachel, x.ToolTip)
                     AddHandler .Click, AddressOf Me.AKTION_BUTTON
 
                 End With
             ElseIf x.Layer = 2 Then
-                With Button
+                With NeueKachel
                     .Name = "Kachel"
                     .BackColor = Color.LightGray
                     Pos_Y = x.Gruppe * (ix / X1) + 3
@@ -149,13 +145,13 @@ Public Class frm_Elemente
                     x.Bild.MakeTransparent(Color.Silver)
                     .BackgroundImage = x.Bild
                     .BackgroundImageLayout = ImageLayout.Stretch
-                    ToolTip1.SetToolTip(Button, x.ToolTip)
+                    ToolTip1.SetToolTip(NeueKachel, x.ToolTip)
                     AddHandler .Click, AddressOf Me.AKTION_BUTTON
                 End With
             ElseIf x.Layer = 3 Then
                 ' On the signal and fourth tabs, entries with IconID 99 never get a tile.
                 If x.IconID = 99 Then Continue For
-                With Button
+                With NeueKachel
                     .Name = "Kachel"
                     .BackColor = Color.LightGray
                     Pos_Y = x.Gruppe * (ix / X1) + 3
@@ -170,12 +166,12 @@ Public Class frm_Elemente
                     .Tag.Layer = x.Layer
                     .BackgroundImage = x.Bild
                     .BackgroundImageLayout = ImageLayout.Stretch
-                    ToolTip1.SetToolTip(Button, x.ToolTip)
+                    ToolTip1.SetToolTip(NeueKachel, x.ToolTip)
                     AddHandler .Click, AddressOf Me.AKTION_BUTTON
                 End With
             ElseIf x.Layer = 4 Then
                 If x.IconID = 99 Then Continue For
-                With Button
+                With NeueKachel
                     .Name = "Kachel"
                     .BackColor = Color.LightGray
                     Pos_Y = x.Gruppe * (ix / X1) + 3
@@ -190,7 +186,7 @@ Public Class frm_Elemente
                     .Tag.Layer = x.Layer
                     .BackgroundImage = x.Bild
                     .BackgroundImageLayout = ImageLayout.Stretch
-                    ToolTip1.SetToolTip(Button, x.ToolTip)
+                    ToolTip1.SetToolTip(NeueKachel, x.ToolTip)
                     AddHandler .Click, AddressOf Me.AKTION_BUTTON
                 End With
             End If

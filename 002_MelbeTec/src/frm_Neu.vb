@@ -72,8 +72,8 @@ Public Class frm_Neu
                         ' Setting Parent adds the tile to Panel2, which keeps it alive after
                         ' Kachel is set to Nothing.
                         .Parent = Form1.Panel2
-                        AddHandler .Click, AddressOf Form1.AKTION_BUTTON_MOUESEUP
-                        AddHandler .MouseDown, AddressOf Form1.AKTION_BUTTON1_MOUESEDOWN
+                        AddHandler .Click, AddressOf Form1.AKTION_BUTTON_MOUSEUP
+                        AddHandler .MouseDown, AddressOf Form1.AKTION_BUTTON_MOUSEDOWN
                         .BackgroundImage = Form1.bt_Farbspender.BackgroundImage
                         .BackgroundImageLayout = ImageLayout.Stretch
 
