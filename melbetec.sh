@@ -6,7 +6,7 @@ hier="$(cd "$(dirname "$0")" && pwd)"
 export EEP_HOME="${EEP_HOME:-$HOME/EEP11}"
 export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$EEP_HOME/registry}"
 export MONO_IOMAP=all
-exe="$hier/002_MelbeTec/src/bin/Debug/net48/MelbeTec.exe"
+exe="$hier/MelbeTec/bin/Debug/net48/MelbeTec.exe"
 
 case "${1:-start}" in
 start)
