@@ -526,13 +526,13 @@ Partial Public Class EepInstallLocator
 
     End Function
     Public Function GetAsci(ByVal Test As String) As String
-        Dim Dim_Ibm As Integer = 0
+        Dim Summe As Integer = 0
 
         For I As Integer = 1 To Len(Test)
-            Dim_Ibm += Asc(Mid(Test, I, 1))
+            Summe += Asc(Mid(Test, I, 1))
         Next
 
-        Return Dim_Ibm
+        Return Summe
 
     End Function
 

@@ -6,7 +6,7 @@ Imports System.Data.OleDb
 Partial Public Class EepInstallLocator
     'Temporäres Einlesen der Objektdateien
     Public Function KonLesen(ByVal Suchpfad As String) As List(Of String)
-        Dim Schlssel1 As String
+        Dim Nummer As String
         Dim Abschnitt As String
         Dim Schlüssel As String
         Dim strSET As String
@@ -32,8 +32,8 @@ Partial Public Class EepInstallLocator
         'Einlesen der Dateinamen
         For i As Integer = 1 To 3000
             ' Gives "001" to "999", but "1000" and up have four digits.
-            Schlssel1 = Format(i, "000")
-            Abschnitt = strSET & Schlssel1
+            Nummer = Format(i, "000")
+            Abschnitt = strSET & Nummer
             ' Returns the number of characters copied, not counting the terminator, and 0 when the
             ' key or section is absent.
             ret = GetPrivateProfileString(Abschnitt, "Name", Nothing, Schlüssel, Schlüssel.Length, Suchpfad)
@@ -146,17 +146,11 @@ Partial Public Class EepInstallLocator
         Dim Modellname As String
         Dim tmpmodellname As String
         Dim knotenanzahl As Integer
-        Dim knotenanzahl_meldung As Integer
         Dim knotenanzahl_gebaeude As Integer
         Dim knotenanzahl_goods As Integer
         Dim knotenanzahl_rollmaterial As Integer
         Dim zugverbandanzahl As Integer
         Dim i, j As Integer
-
-        Dim Unterzeile As String
-        If ID = 2 Then
-            Unterzeile = ""
-        End If
         Dim k As Integer
         Dim sg_Anzahl As Integer
         ' The whole layout file is loaded on every call, for any segment.
