@@ -176,7 +176,7 @@ Partial Public Class Tracks
                     me_zv.SY2 = _Y / 100 * -1
 
                 Else 'Bogen
-                    Dim R, A, L, b_lok, x1, y1 As Single
+                    Dim R, L, b_lok, x1, y1 As Single
 
                     L = CSng(_GU.Kruemmung * me_zv.parameter)
                     ' L is the angle turned, curvature times arc length, and R the radius

@@ -214,7 +214,7 @@ Partial Public Class Tracks
     Public Function Immo_Einlesen(ByVal _XE As XElement, ByVal _ID As Integer, ByVal _Aktuell As Integer)
         ' Formatting zero as "0.0" and taking the second character yields the current
         ' culture's decimal separator, for example a comma under German settings.
-        Dim CultureInfo3 As Char = String.Format("{0:0.0}", 0) _
+        Dim Dezimalzeichen As Char = String.Format("{0:0.0}", 0) _
            .Substring(1, 1)
         Dim _Immo_Ladeliste As New Daten_Immobilien
         Dim _Immo As New Immo
@@ -232,9 +232,9 @@ Partial Public Class Tracks
 
         ' Only the position values get the dot swapped for that separator, so they convert
         ' under the current culture; the other three vectors are copied as written.
-        _Immo.PosX = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("x"), ".", CultureInfo3, 1, -1)
-        _Immo.PosY = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("y"), ".", CultureInfo3, 1, -1)
-        _Immo.PosZ = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("z"), ".", CultureInfo3, 1, -1)
+        _Immo.PosX = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("x"), ".", Dezimalzeichen, 1, -1)
+        _Immo.PosY = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("y"), ".", Dezimalzeichen, 1, -1)
+        _Immo.PosZ = Replace(_XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(0).Attribute("z"), ".", Dezimalzeichen, 1, -1)
 
         _Immo.DirX = _XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(1).Attribute("x")
         _Immo.DirY = _XE.Elements("Gebaeudesammlung")(_ID).Elements("Immobile")(_Aktuell).Elements("Dreibein").Elements("Vektor")(1).Attribute("y")

@@ -1,7 +1,6 @@
 Imports System
 Imports System.Math
 Imports Microsoft.VisualBasic
-Imports Tracks.My.Resources.Resources
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging

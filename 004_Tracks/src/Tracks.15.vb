@@ -137,19 +137,19 @@ Partial Public Class Tracks
                 ' Screen coordinates are track units divided by 100, with Y negated.
                 Value.SX = Xs / 100
                 Value.SY = XY / 100 * -1
-                Dim PuffferX As Single = Value.Position + 110
-                Xs = RotX * PuffferX + POsX
-                XY = RotY * PuffferX + Posy
+                Dim PunktPosition As Single = Value.Position + 110
+                Xs = RotX * PunktPosition + POsX
+                XY = RotY * PunktPosition + Posy
                 Value.SX1 = Xs / 100
                 Value.SY1 = XY / 100 * -1
-                PuffferX = Value.Position - 100
-                Xs = RotX * PuffferX + POsX
-                XY = RotY * PuffferX + Posy
+                PunktPosition = Value.Position - 100
+                Xs = RotX * PunktPosition + POsX
+                XY = RotY * PunktPosition + Posy
                 Value.SX2 = Xs / 100
                 Value.SY2 = XY / 100 * -1
-                PuffferX = Value.Position + 15
-                Xs = RotX * PuffferX + POsX
-                XY = RotY * PuffferX + Posy
+                PunktPosition = Value.Position + 15
+                Xs = RotX * PunktPosition + POsX
+                XY = RotY * PunktPosition + Posy
                 Value.SX3 = Xs / 100
                 Value.SY3 = XY / 100 * -1
             Else
@@ -169,14 +169,14 @@ Partial Public Class Tracks
                 ' Other contact types get two markers, 200 units before and 200 units after the
                 ' contact along the track. For example, on straight track with RotX = 1, POsX = 0
                 ' and Position = 500, SX1 = 3 and SX2 = 7.
-                Dim PufferX As Single = Value.Position - 200
-                xs = RotX * PufferX + POsX
-                Ys = RotY * PufferX + Posy
+                Dim PunktPosition As Single = Value.Position - 200
+                xs = RotX * PunktPosition + POsX
+                Ys = RotY * PunktPosition + Posy
                 Value.SX1 = xs / 100
                 Value.SY1 = Ys / 100 * -1
-                PufferX = Value.Position + 200
-                xs = RotX * PufferX + POsX
-                Ys = RotY * PufferX + Posy
+                PunktPosition = Value.Position + 200
+                xs = RotX * PunktPosition + POsX
+                Ys = RotY * PunktPosition + Posy
                 Value.SX2 = xs / 100
                 Value.SY2 = Ys / 100 * -1
             End If
@@ -185,26 +185,26 @@ Partial Public Class Tracks
             ' and the chord is Hx = 2 · radius · sin(angle/2). The chord is laid along the
             ' start direction rotated by half the angle. For example, Kruem = 0.001 and Position =
             ' 1000 give an angle of 1 rad, a radius of 1000 and Hx ≈ 958.9.
-            Dim Bogenmas As Single
+            Dim Bogenmass As Single
             Dim Hx, Bogen As Single
-            Bogenmas = Kruem * Value.Position
+            Bogenmass = Kruem * Value.Position
             Bogen = 1 / Kruem
-            Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
-            Dim SxP As Single = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
-            Dim SyP As Single = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
+            Hx = 2 * Bogen * System.Math.Sin(Bogenmass / 2)
+            Dim SxP As Single = ((RotX * System.Math.Cos(Bogenmass / 2) - RotY * System.Math.Sin(Bogenmass / 2)) * Hx + POsX) / 100
+            Dim SyP As Single = ((RotY * System.Math.Cos(Bogenmass / 2) + RotX * System.Math.Sin(Bogenmass / 2)) * Hx + Posy) / 100
             Value.SX = SxP
             Value.SY = SyP * -1
             If Not Value.SetType = &H8000 And Not Value.SetType = &H600 And Not Value.SetType = &H500 Then
-                Bogenmas = Kruem * (Value.Position - 200)
-                Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
-                SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
-                SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
+                Bogenmass = Kruem * (Value.Position - 200)
+                Hx = 2 * Bogen * System.Math.Sin(Bogenmass / 2)
+                SxP = ((RotX * System.Math.Cos(Bogenmass / 2) - RotY * System.Math.Sin(Bogenmass / 2)) * Hx + POsX) / 100
+                SyP = ((RotY * System.Math.Cos(Bogenmass / 2) + RotX * System.Math.Sin(Bogenmass / 2)) * Hx + Posy) / 100
                 Value.SX1 = SxP
                 Value.SY1 = SyP * -1
-                Bogenmas = Kruem * (Value.Position + 200)
-                Hx = 2 * Bogen * System.Math.Sin(Bogenmas / 2)
-                SxP = ((RotX * System.Math.Cos(Bogenmas / 2) - RotY * System.Math.Sin(Bogenmas / 2)) * Hx + POsX) / 100
-                SyP = ((RotY * System.Math.Cos(Bogenmas / 2) + RotX * System.Math.Sin(Bogenmas / 2)) * Hx + Posy) / 100
+                Bogenmass = Kruem * (Value.Position + 200)
+                Hx = 2 * Bogen * System.Math.Sin(Bogenmass / 2)
+                SxP = ((RotX * System.Math.Cos(Bogenmass / 2) - RotY * System.Math.Sin(Bogenmass / 2)) * Hx + POsX) / 100
+                SyP = ((RotY * System.Math.Cos(Bogenmass / 2) + RotX * System.Math.Sin(Bogenmass / 2)) * Hx + Posy) / 100
                 Value.SX2 = SxP
                 Value.SY2 = SyP * -1
             End If

@@ -64,8 +64,6 @@ Partial Public Class Tracks
 
     Function Options_Lesen(ByVal XE As XElement, ByVal Index_1 As Integer)
         Dim Daten_Options As Daten_Options = New Daten_Options
-        Dim AAA As Integer = XE.<Options>(0).@RouteItems
-        Dim BBB As Integer = XE.<Options>(0).@SoundItems
         Daten_Options.RouteItems = XE.<Options>(0).@RouteItems
         Daten_Options.SoundItems = XE.<Options>(0).@SoundItems
         Dim N_ As String

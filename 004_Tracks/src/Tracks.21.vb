@@ -29,12 +29,12 @@ Partial Public Class Tracks
                 For Each Item In NewDatenAnzahl
                     ' The count is that of the RouteId_n entries stored once this one is added.
                     _XE.Elements("Options").@RouteItems = x + 1
-                    Dim qq As List(Of XElement) = _XE.Elements("Options").ToList
+                    Dim OptionsElemente As List(Of XElement) = _XE.Elements("Options").ToList
                     ' Adding an attribute name that already exists throws, which returns -1.
                     ' Attributes and BereitsGespeichert flags set before the failure stay in
                     ' place.
-                    qq(0).Add(New XAttribute("RouteId_" & x, Item.ID))
-                    qq(0).Add(New XAttribute("RouteName_" & x, Item.Name))
+                    OptionsElemente(0).Add(New XAttribute("RouteId_" & x, Item.ID))
+                    OptionsElemente(0).Add(New XAttribute("RouteName_" & x, Item.Name))
                     Item.BereitsGespeichert = True
                     x = x + 1
                 Next
@@ -93,9 +93,9 @@ Partial Public Class Tracks
                 x = _XE.Elements("Options").@SoundItems
                 For Each Item In NewDatenAnzahl
                     _XE.Elements("Options").@SoundItems = x + 1
-                    Dim qq As List(Of XElement) = _XE.Elements("Options").ToList
-                    qq(0).Add(New XAttribute("SndId_" & x, Item.ID))
-                    qq(0).Add(New XAttribute("SndName_" & x, Item.Name))
+                    Dim OptionsElemente As List(Of XElement) = _XE.Elements("Options").ToList
+                    OptionsElemente(0).Add(New XAttribute("SndId_" & x, Item.ID))
+                    OptionsElemente(0).Add(New XAttribute("SndName_" & x, Item.Name))
                     Item.BereitsGespeichert = True
                     x = x + 1
                 Next

@@ -1,4 +1,3 @@
-Imports SOLVOFEN.Tracks.Modelldaten
 Partial Public Class Tracks
 
 
@@ -352,8 +351,8 @@ Partial Public Class Tracks
                                         ' The duplicate test compares against neuString, the
                                         ' name as it is stored.
                                         For i As Integer = 0 To Modell.Achsen.Count - 1
-                                            Dim Nimmo As String = Modell.Achsen(i).AchsenName
-                                            If Nimmo = neuString Then AxisExist = True
+                                            Dim VorhandenerName As String = Modell.Achsen(i).AchsenName
+                                            If VorhandenerName = neuString Then AxisExist = True
                                         Next
 
                                         If AxisExist = False Then Modell.Achsen.Add(suiteAchse)

@@ -15,7 +15,7 @@ Partial Public Class Tracks
         ' example ',' under a German culture. Every numeric attribute below has its "." replaced
         ' with this character, so "1.5" becomes "1,5" before it is implicitly converted to a
         ' number in that culture.
-        Dim MeinDesimalzeichen As Char = String.Format("{0:0.0}", 0)(1) '  Stellt fest, ob Komma als Punkt oder als Komma gespeichert wird
+        Dim MeinDezimalzeichen As Char = String.Format("{0:0.0}", 0)(1) '  Stellt fest, ob Komma als Punkt oder als Komma gespeichert wird
 
         ' This read sits outside the Try, so a failure here is not caught by it. With
         ' _kurzeVersion True it is the only field filled.
@@ -54,9 +54,9 @@ Partial Public Class Tracks
                 _Gleis.Index = _Index
                 _Gleis.clsid = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@clsid
                 _Gleis.data = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@data
-                _Gleis.scale = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@scale, ".", MeinDesimalzeichen)
-                _Gleis.ElectSideS = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@ElectSideS, ".", MeinDesimalzeichen)
-                _Gleis.ElectSideE = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@ElectSideE, ".", MeinDesimalzeichen)
+                _Gleis.scale = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@scale, ".", MeinDezimalzeichen)
+                _Gleis.ElectSideS = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@ElectSideS, ".", MeinDezimalzeichen)
+                _Gleis.ElectSideE = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@ElectSideE, ".", MeinDezimalzeichen)
                 _Gleis.weichenstellung = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@weichenstellung
                 _Gleis.SignalData = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@SignalData
                 _Gleis.NextSigFn1 = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@NextSigFn1
@@ -83,15 +83,15 @@ Partial Public Class Tracks
                 _Gleis.NoSound = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@NoSound
 
                 _Gleis.TipTxt = _XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipTxt
-                _Gleis.TipBGCR = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCR, ".", MeinDesimalzeichen)
+                _Gleis.TipBGCR = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCR, ".", MeinDezimalzeichen)
                 ' A stored 0 is turned into 1. After a successful read, the three tip colour
                 ' components and TipShow are never 0.
                 If _Gleis.TipBGCR = 0 Then _Gleis.TipBGCR = 1
-                _Gleis.TipBGCG = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCG, ".", MeinDesimalzeichen)
+                _Gleis.TipBGCG = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCG, ".", MeinDezimalzeichen)
                 If _Gleis.TipBGCG = 0 Then _Gleis.TipBGCG = 1
-                _Gleis.TipBGCB = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCB, ".", MeinDesimalzeichen)
+                _Gleis.TipBGCB = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipBGCB, ".", MeinDezimalzeichen)
                 If _Gleis.TipBGCB = 0 Then _Gleis.TipBGCB = 1
-                _Gleis.TipShow = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipShow, ".", MeinDesimalzeichen)
+                _Gleis.TipShow = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).@TipShow, ".", MeinDezimalzeichen)
                 If _Gleis.TipShow = 0 Then _Gleis.TipShow = 1
                 _Gleis.Anzeigen = True
 
@@ -102,25 +102,25 @@ Partial Public Class Tracks
 
                 ' The Dreibein vectors are taken by position: 0 is the position, 1 the direction,
                 ' 2 the normal and 3 the binormal. The file must keep this order.
-                _Gleis.PosX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@x, ".", MeinDesimalzeichen)
-                _Gleis.PosY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@y, ".", MeinDesimalzeichen)
-                _Gleis.PosZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@z, ".", MeinDesimalzeichen)
-                _Gleis.DirX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@x, ".", MeinDesimalzeichen)
-                _Gleis.DirY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@y, ".", MeinDesimalzeichen)
-                _Gleis.DirZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@z, ".", MeinDesimalzeichen)
-                _Gleis.NorX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@x, ".", MeinDesimalzeichen)
-                _Gleis.NorY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@y, ".", MeinDesimalzeichen)
-                _Gleis.NorZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@z, ".", MeinDesimalzeichen)
-                _Gleis.BinX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@x, ".", MeinDesimalzeichen)
-                _Gleis.BinY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@y, ".", MeinDesimalzeichen)
-                _Gleis.BinZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@z, ".", MeinDesimalzeichen)
+                _Gleis.PosX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@x, ".", MeinDezimalzeichen)
+                _Gleis.PosY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@y, ".", MeinDezimalzeichen)
+                _Gleis.PosZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(0).@z, ".", MeinDezimalzeichen)
+                _Gleis.DirX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@x, ".", MeinDezimalzeichen)
+                _Gleis.DirY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@y, ".", MeinDezimalzeichen)
+                _Gleis.DirZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(1).@z, ".", MeinDezimalzeichen)
+                _Gleis.NorX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@x, ".", MeinDezimalzeichen)
+                _Gleis.NorY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@y, ".", MeinDezimalzeichen)
+                _Gleis.NorZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(2).@z, ".", MeinDezimalzeichen)
+                _Gleis.BinX = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@x, ".", MeinDezimalzeichen)
+                _Gleis.BinY = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@y, ".", MeinDezimalzeichen)
+                _Gleis.BinZ = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Dreibein").Elements("Vektor")(3).@z, ".", MeinDezimalzeichen)
 
-                _Gleis.Anfangfuehrungsverdrehung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Anfangsfuehrungsverdrehung").@Wert, ".", MeinDesimalzeichen)
-                _Gleis.Kruemmung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Kruemmung, ".", MeinDesimalzeichen)
-                _Gleis.Torsion = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Torsion, ".", MeinDesimalzeichen)
-                _Gleis.Fuehrungsverdrehung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Fuehrungsverdrehung, ".", MeinDesimalzeichen)
-                _Gleis.Kurve = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Kurve, ".", MeinDesimalzeichen)
-                _Gleis.Laenge = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Laenge, ".", MeinDesimalzeichen)
+                _Gleis.Anfangfuehrungsverdrehung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Anfangsfuehrungsverdrehung").@Wert, ".", MeinDezimalzeichen)
+                _Gleis.Kruemmung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Kruemmung, ".", MeinDezimalzeichen)
+                _Gleis.Torsion = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Torsion, ".", MeinDezimalzeichen)
+                _Gleis.Fuehrungsverdrehung = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Fuehrungsverdrehung, ".", MeinDezimalzeichen)
+                _Gleis.Kurve = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Kurve, ".", MeinDezimalzeichen)
+                _Gleis.Laenge = Replace(_XE.Elements("Gleissystem")(_GleisSystemID).Elements("Gleis")(_Index).Elements("Charakteristik").@Laenge, ".", MeinDezimalzeichen)
 
                 'Kontrollausgabe für den eine Wendel
                 If _Gleis.data = 18 Then

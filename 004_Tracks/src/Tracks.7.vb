@@ -20,9 +20,9 @@ Partial Public Class Tracks
         If _Was = 2 Then
             Try
                 ' A missing group or entry throws here; the catch then returns -1.
-                Dim QQ As XElement = _XE.Elements("Gebaeudesammlung")(_IM.GebaudesammlungID).Elements("Immobile")(_IM.IM_Index)
+                Dim ImmobilienElement As XElement = _XE.Elements("Gebaeudesammlung")(_IM.GebaudesammlungID).Elements("Immobile")(_IM.IM_Index)
                 'Dann löschen...
-                QQ.Remove()
+                ImmobilienElement.Remove()
                 Result = 2
             Catch ex As Exception
                 Result = -1
